@@ -1,0 +1,16 @@
+''' <summary>
+''' Values start at 1, so a default zero matches no member.
+''' </summary>
+Public Enum YesNo
+    Yes = 1
+    No = 2
+End Enum
+
+''' <summary>
+''' SendAll's value equals SendTextOnly Or SendImageOnly.
+''' </summary>
+Public Enum sendType
+    SendTextOnly = 1
+    SendImageOnly = 2
+    SendAll = 3
+End Enum
