@@ -14,3 +14,13 @@ Public Enum sendType
     SendImageOnly = 2
     SendAll = 3
 End Enum
+
+''' <summary>
+''' An article's upload state, as fmBase.state2name names it.
+''' </summary>
+Public Enum newsState
+    None = -1
+    InputDone = 1
+    Uploaded = 2
+    Uploaded_No_Image = 3
+End Enum

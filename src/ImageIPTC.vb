@@ -6,7 +6,7 @@ Imports System.ComponentModel
 ''' </summary>
 Public Class ImageIPTC
     ''' <summary>
-    ''' Set when the object is created; only Load replaces it.
+    ''' Set when the object is created; Load, or the photo's own date, replaces it.
     ''' </summary>
     Private _DateCreated As DateTime = Now
     Private _Source As String = ""
@@ -48,12 +48,15 @@ Public Class ImageIPTC
 
 #Region "屬性視窗"
     ''' <summary>
-    ''' Read-only in the grid. Its value comes from construction time or from Load.
+    ''' Read-only in the grid. Its value comes from construction time, from Load or from the photo.
     ''' </summary>
-    <Description("拍攝或見刊日期, 創作日期")> <DisplayName("建立日期")> <Category("日期")> Public ReadOnly Property DateCreated() As DateTime
+    <Description("拍攝或見刊日期, 創作日期")> <DisplayName("建立日期")> <Category("日期")> <[ReadOnly](True)> Public Property DateCreated() As DateTime
         Get
             Return _DateCreated
         End Get
+        Set(ByVal value As DateTime)
+            _DateCreated = value
+        End Set
     End Property
 
     <Category("來源位置"), DisplayName("國家")> <Description("國家")> Public Property CountryName() As String
@@ -460,7 +463,7 @@ Public Class ImageIPTC
         Set(ByVal value As String)
             If value Is Nothing Then Exit Property
             ' Only text starting with the LT_NOTES header written by the getter is decoded.
-            If (value.Substring(0, 8) = "LT_NOTES") Then
+            If value.StartsWith("LT_NOTES") Then
                 Dim v As String = value
                 Dim vs() As String
                 ' Because every line ends with vbCr, the split yields a trailing empty element.

@@ -25,6 +25,8 @@ Partial Class fmList
         Me.colState = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.colUpdateTime = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.btSetting = New System.Windows.Forms.Button()
+        Me.btNew = New System.Windows.Forms.Button()
+        Me.btTest = New System.Windows.Forms.Button()
         CType(Me.gvNews, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -78,10 +80,30 @@ Partial Class fmList
         Me.btSetting.Text = "設定"
         Me.btSetting.UseVisualStyleBackColor = True
         '
+        'btNew
+        '
+        Me.btNew.Location = New System.Drawing.Point(110, 12)
+        Me.btNew.Name = "btNew"
+        Me.btNew.Size = New System.Drawing.Size(90, 28)
+        Me.btNew.TabIndex = 2
+        Me.btNew.Text = "新增新聞稿"
+        Me.btNew.UseVisualStyleBackColor = True
+        '
+        'btTest
+        '
+        Me.btTest.Location = New System.Drawing.Point(208, 12)
+        Me.btTest.Name = "btTest"
+        Me.btTest.Size = New System.Drawing.Size(90, 28)
+        Me.btTest.TabIndex = 3
+        Me.btTest.Text = "照片工具"
+        Me.btTest.UseVisualStyleBackColor = True
+        '
         'fmList
         '
         Me.ClientSize = New System.Drawing.Size(684, 460)
         Me.Controls.Add(Me.btSetting)
+        Me.Controls.Add(Me.btNew)
+        Me.Controls.Add(Me.btTest)
         Me.Controls.Add(Me.gvNews)
         Me.Icon = My.Resources.emblem_important_2
         Me.Name = "fmList"
@@ -97,4 +119,6 @@ Partial Class fmList
     Friend WithEvents colState As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colUpdateTime As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents btSetting As System.Windows.Forms.Button
+    Friend WithEvents btNew As System.Windows.Forms.Button
+    Friend WithEvents btTest As System.Windows.Forms.Button
 End Class

@@ -174,6 +174,7 @@ Public Class fmTest
             tbDesc.Text = iptc.Caption
             pgIPTC.SelectedObject = iptc
             pgEXIF.SelectedObject = New ExifWorks(FileName)
+            EachEXIF()
         End If
     End Sub
 

@@ -33,9 +33,8 @@ Public Class newsImage
         Dim strImgNote As String = rs.Item("imgNote")
         ' The stored note is "ObjName#note", split at the first '#', so later '#' stay in imgNote.
         Dim n As Integer = strImgNote.IndexOf("#")
-        ' Only a '#' after at least one character sets ObjName. Otherwise the whole text is the
-        ' note.
-        If n > 0 Then
+        ' Without a '#' the whole text is the note; AddNew writes "#note" when ObjName is empty.
+        If n >= 0 Then
             ObjName = strImgNote.Substring(0, n)
             imgNote = strImgNote.Substring(n + 1)
         Else

@@ -7,6 +7,7 @@ Imports System.Data.SqlServerCe
 ''' AppDomain's "DataDirectory" points at; the workspace (savePath) lies in it too.
 ''' </summary>
 Public MustInherit Class DbTest
+    Implements IDisposable
     Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "NewsEditTests", Guid.NewGuid().ToString("N"))
 
     Protected Sub New()
@@ -18,6 +19,10 @@ Public MustInherit Class DbTest
             cmd.CommandText = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NewsEdit.sql"))
             cmd.ExecuteNonQuery()
         End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        StopAnswering()
     End Sub
 
     ''' <summary>The profile as fmSetting stores it, with its workspace in the test's folder.</summary>

@@ -1,0 +1,196 @@
+Public Class EditorTests
+    Inherits DbTest
+
+    ''' <summary>A new article in the editor as fmList opens it, typed and saved.</summary>
+    Private Function NewArticle(title As String) As fmNewsEditv2
+        AddProfile()
+        Dim f As New fmNewsEditv2
+        f.newsAdd()
+        f.Show()
+        f.txtTitleMain.Text = title
+        f.txtContent.Text &= "內文"
+        f.btSave.PerformClick()
+        Return f
+    End Function
+
+    Private Function AddPhoto(f As fmNewsEditv2, tagged As Boolean) As String
+        ChooseFile(MakePhoto(Path.Combine(Folder, If(tagged, "tagged.jpg", "plain.jpg")), tagged))
+        f.btImageAdd.PerformClick()
+        Return f.txtImgId.Text
+    End Function
+
+    <Fact>
+    Public Sub ArticleIsSavedReloadedAndPaged()
+        Dim newsId As Integer
+        Using f = NewArticle("第一則")
+            newsId = f.txtNewsId.Text
+            Assert.Equal(Now.ToString("yyMMdd") & "001", f.txtNewsId.Text)
+            Assert.False(f.btSave.Enabled)
+            f.txtContent.Text &= "補充"
+            Assert.True(f.btSave.Enabled)
+            f.btSave.PerformClick()
+            Assert.Equal("2", f.txtVersionSub.Text)
+        End Using
+        Dim saved As New news(newsId)
+        Assert.Equal("第一則", saved.titleMain)
+        Assert.Equal("〔記者王小明／台北報導〕內文補充", saved.newsContent)
+        Assert.Equal(newsState.InputDone, CType(saved.uploadState, newsState))
+        AddNews(newsId + 1, "第二則")
+
+        Using f As New fmNewsEditv2
+            Assert.True(f.newsUpdate(newsId))
+            f.Show()
+            Assert.Equal("修改未傳", f.txtStateName.Text)
+            f.btNewsNext.PerformClick()
+            Assert.Equal("第二則", f.txtTitleMain.Text)
+            f.btNewsNext.PerformClick()
+            Assert.Equal(CStr(newsId + 1), f.txtNewsId.Text)
+            f.btNewsPrev.PerformClick()
+            Assert.Equal("第一則", f.txtTitleMain.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhotoIsAddedToTheArticle()
+        Using f = NewArticle("有照片")
+            Dim imgId = AddPhoto(f, False)
+            Dim newsId As Integer = f.txtNewsId.Text
+            Assert.Equal(Now.ToString("yyyyMMdd") & "001", imgId)
+            Dim row As New newsImage(imgId)
+            Assert.True(row.FindData)
+            Assert.Equal(Path.Combine(Folder, "plain.jpg"), row.imgNote)
+            Dim work As String = (New userInfo).savePath
+            Assert.True(File.Exists(String.Format("{0}\{1}\{2}.jpg", work, f.newsId2Path(newsId), imgId)))
+            Assert.True(File.Exists(String.Format("{0}\unpack\{1}\{2}.jpg", work, newsId, imgId)))
+            Assert.Equal(1, (New news(newsId)).imgCount)
+            Assert.Equal("（記者王小明攝）", f.txtImageDesc.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhotoExifReachesTheDecodedValues()
+        Using f = NewArticle("相機資料")
+            AddPhoto(f, True)
+            Dim exif = CType(f.pgEXIF.SelectedObject, ImageEXIF)
+            Assert.Equal("Canon", exif.Make)
+            Assert.Equal("6, 順時鐘翻轉270度", exif.Orientation)
+            Assert.Equal("3, 光圈優先", exif.Exposureprogram)
+            Assert.Equal("25, 自動", exif.Flash)
+            Assert.Equal("1/200", exif.Exposuretime)
+            Assert.Equal(64, exif.Width)
+            Assert.Equal(0, exif.PixelDimension.X)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhotoCaptionAndIptcAreSavedIntoThePhotoAndTheRow()
+        Using f = NewArticle("圖說")
+            Dim imgId = AddPhoto(f, True)
+            Dim newsId As String = f.txtNewsId.Text
+            Assert.Equal("台北街頭", f.txtImageDesc.Text)
+            Dim iptc = CType(f.pgIPTC.SelectedObject, ImageIPTC)
+            Assert.Equal("台北,街頭", iptc.Keywords)
+            Assert.Equal("王小明", iptc.Byline)
+            iptc.Category.Value = "15007001"
+            f.txtImageDesc.Text = "台北街頭的黃昏"
+            Assert.True(f.btImageSave.Enabled)
+            f.btImageSave.PerformClick()
+
+            Dim photo As New AxcsXImage.AxImageBox
+            photo.LoadFromFile(String.Format("{0}\unpack\{1}\{2}.jpg", (New userInfo).savePath, newsId, imgId))
+            Assert.Equal("台北街頭的黃昏", photo.FFO_Caption)
+            Assert.Equal("台北街頭的黃昏", photo.FFO_Headline)
+            Assert.Equal("15007001", photo.FFO_Category)
+            Assert.Equal("B-" & imgId.Substring(2, 6) & "-12345-" & imgId.Substring(8, 3) & ".jpg", photo.FFO_ObjectName)
+            Assert.Equal({"台北", "街頭"}, Enumerable.Range(0, photo.FFO_KeywordsCount).Select(Function(i) photo.FFO_Keywords(i)))
+            Assert.True(photo.FFO_CopyrightFlag)
+
+            Dim stored As New ImageIPTC With {.imgId = imgId, .newsId = newsId}
+            Assert.True(stored.Load())
+            Assert.Equal("台北街頭的黃昏", stored.Caption)
+            Assert.Equal("15007001", stored.Category.Value)
+            Assert.Equal("範例新聞", stored.Source)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpecialInstructionsEncodeAndDecode()
+        Dim iptc As New ImageIPTC With {.ManuSctipt = "新聞稿", .RelevantUnit = "體育組", .ExclusivePhoto = YesNo.Yes, .NotBeCroppedDesc = "勿裁"}
+        Dim text = iptc.SpecialInstructions
+        Assert.Equal("LT_NOTES" & vbCr & "1%%%新聞稿" & vbCr & "0%%%0" & vbCr & "1%%%體育組" & vbCr & "1;" & vbCr & "0%%%0" & vbCr & "1%%%勿裁" & vbCr, text)
+
+        Dim back As New ImageIPTC With {.TextReporter = "舊的", .MainPhoto = YesNo.Yes}
+        back.SpecialInstructions = text
+        Assert.Equal("新聞稿", back.ManuSctipt)
+        Assert.Equal("", back.TextReporter)
+        Assert.Equal(YesNo.Yes, back.ExclusivePhoto)
+        Assert.Equal(YesNo.No, back.MainPhoto)
+        Assert.Equal(YesNo.Yes, back.NotBeCropped)
+        Assert.Equal("勿裁", back.NotBeCroppedDesc)
+
+        back.SpecialInstructions = "其他程式的說明"
+        Assert.Equal("新聞稿", back.ManuSctipt)
+    End Sub
+
+    <Fact>
+    Public Sub AttachmentIsAddedSavedAndDeleted()
+        Dim doc = Path.Combine(Folder, "資料.txt")
+        File.WriteAllText(doc, "附件")
+        Using f = NewArticle("有附件")
+            f.tcGroup.SelectedTab = f.tpFiles
+            ChooseFile(doc)
+            f.btAttAdd.PerformClick()
+            Dim attId As String = f.txtAttId.Text
+            Assert.Equal(Now.ToString("yyyyMM") & "0001", attId)
+            Assert.Equal("資料.txt", f.txtAttName.Text)
+            Assert.True(File.Exists(String.Format("{0}\unpack\{1}\{2}.bin", (New userInfo).savePath, f.txtNewsId.Text, attId)))
+
+            f.txtAttDesc.Text = "受訪者資料"
+            f.btAttSave.PerformClick()
+            Assert.Equal("受訪者資料", (New newsAttach(attId)).attDesc)
+
+            ConfirmAsk(2)
+            f.btAttDel.PerformClick()
+            Assert.Equal(0, f.gvAttList.Rows.Count)
+            Assert.NotEqual("", (New newsAttach(attId)).attDeleteTime)
+            Assert.Empty((New news(CInt(f.txtNewsId.Text))).getAttatchData().Rows)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CategoryPickerWalksItsThreeLevels()
+        Using f As New fmCategory With {.Value = "04003002"}
+            f.Show()
+            Assert.Equal("經濟、商業與金融", f.cbCategoryMain.Text)
+            Assert.Equal({"04003000", "04003001", "04003002", "04003005"}, f.cbCategorySub.Items.Cast(Of fmCategory.ComboBoxItem)().Select(Function(i) i.Value))
+            Assert.Equal("04003002", f.Value)
+
+            f.cbCategoryMain.SelectedIndex = 2
+            Assert.Equal("體育", f.cbCategoryMain.Text)
+            f.cbCategoryProperty.SelectedIndex = 1
+            Assert.Equal("棒球", f.cbCategoryProperty.Text)
+            Assert.Equal({"15007000", "15007001"}, f.cbCategorySub.Items.Cast(Of fmCategory.ComboBoxItem)().Select(Function(i) i.Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhotoToolShowsAPhotoAndSavesItsTaggedCopy()
+        Dim dir = Path.Combine(Folder, "photos")
+        Directory.CreateDirectory(dir)
+        Dim photo = MakePhoto(Path.Combine(dir, "tagged.jpg"), True)
+        Using f As New fmTest
+            f.Show()
+            ChooseFile(photo)
+            ClickOn(f.pbImage)
+            Assert.Equal("台北街頭", f.tbDesc.Text)
+            Assert.Equal("Canon", CType(f.pgEXIF.SelectedObject, ExifWorks).Make)
+            Assert.Contains("make=Canon", f.tbEXIF.Text)
+            f.tbDesc.Text = "新的圖說"
+            f.btSave.PerformClick()
+        End Using
+        Dim copy As New AxcsXImage.AxImageBox
+        copy.LoadFromFile(dir & "\001.jpg")
+        Assert.Equal("新的圖說", copy.FFO_Caption)
+        Assert.Equal("Canon", copy.ExifValueByName("make"))
+    End Sub
+End Class
