@@ -916,7 +916,7 @@ Public Class fmNewsEditv2
             End If
         End If
 
-        Dim imagePath As String = String.Format("{0}\{1}\", appPath, newsId2Path(txtNewsId.Text))
+        Dim imagePath As String = String.Format("{0}\{1}", appPath, newsId2Path(txtNewsId.Text))
 
         ' 顯示新聞圖
         Dim imgData As ADOTable = nowNewsData.getImageData()

@@ -64,6 +64,12 @@ Public Class EditorTests
             Assert.True(File.Exists(String.Format("{0}\unpack\{1}\{2}.jpg", work, newsId, imgId)))
             Assert.Equal(1, (New news(newsId)).imgCount)
             Assert.Equal("（記者王小明攝）", f.txtImageDesc.Text)
+
+            Using reopened As New fmNewsEditv2
+                reopened.newsUpdate(newsId)
+                Assert.Equal(imgId, reopened.gvImageList.Rows(0).Cells(1).Value)
+                Assert.NotNull(reopened.gvImageList.Rows(0).Cells(0).Value)
+            End Using
         End Using
     End Sub
 
