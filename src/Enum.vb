@@ -23,4 +23,5 @@ Public Enum newsState
     InputDone = 1
     Uploaded = 2
     Uploaded_No_Image = 3
+    UploadFailed = 4
 End Enum

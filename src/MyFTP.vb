@@ -8,8 +8,8 @@ Public Class MyFTP
     Private userId As String = ""
     Private fileName As String = ""
     Private okFileName As String = ""
-    Private svr As String = "ftp.newspaper.example"
-    Private pot As Integer = 21
+    Private svr As String = My.Settings.FtpServer
+    Private pot As Integer = My.Settings.FtpPort
     Private uid As String = "ftpuser"
     Private pwd As String = "YOUR_FTP_PASSWORD"
     Private ftpUrl As String = svr

@@ -30,19 +30,59 @@ Public Class fmList
     End Sub
 
     ''' <summary>
-    ''' Opens the editor on a new article (newsId 0) or a stored one, and refreshes the list after.
+    ''' The editor on a new article (newsId 0) or a stored one; its posts come here.
     ''' </summary>
+    Friend Function OpenEditor(ByVal newsId As Integer) As fmNewsEditv2
+        Dim f As New fmNewsEditv2
+        AddHandler f.Send, AddressOf Editor_Send
+        If newsId = 0 Then
+            f.newsAdd()
+        Else
+            f.newsUpdate(newsId)
+        End If
+        Return f
+    End Function
+
     Private Sub ShowEditor(ByVal newsId As Integer)
-        Using f As New fmNewsEditv2
-            If newsId = 0 Then
-                f.newsAdd()
-            Else
-                f.newsUpdate(newsId)
-            End If
+        Using f = OpenEditor(newsId)
             f.ShowDialog(Me)
         End Using
         LoadList()
     End Sub
+
+    Private Sub Editor_Send(ByVal newsId As Integer, ByVal version As Integer, ByVal sendType As sendType)
+        If Not Post(newsId, version, sendType) Then MsgBox("傳送失敗", , "發稿")
+        LoadList()
+    End Sub
+
+    ''' <summary>
+    ''' Packs the article's unpack folder into newsId_version.zip (the photos only when sendType
+    ''' holds SendImageOnly) and uploads it; the sent photos then leave the folder.
+    ''' </summary>
+    Public Function Post(ByVal newsId As Integer, ByVal version As Integer, ByVal sendType As sendType) As Boolean
+        Dim usr As New userInfo
+        Dim unpackPath As String = String.Format("{0}\unpack\{1}", usr.savePath, newsId)
+        Dim zipName As String = String.Format("{0}_{1}.zip", newsId, version)
+        Dim zipPath As String = String.Format("{0}\{1}", usr.savePath, zipName)
+        Dim withPhotos As Boolean = (sendType And sendType.SendImageOnly) <> 0
+        Dim photos() As String = IO.Directory.GetFiles(unpackPath, "*.jpg")
+        ' ZipDir adds to an archive that is already there.
+        If IO.File.Exists(zipPath) Then IO.File.Delete(zipPath)
+        Call New MyZip().ZipDir(IO.Directory.GetFiles(unpackPath).Where(Function(fn) withPhotos OrElse Not photos.Contains(fn)).ToArray(), zipPath)
+
+        Dim sent As Boolean
+        Try
+            Using ftp As New MyFTP(usr.staffNo, String.Format("{0}_{1}.tmp", newsId, version), zipName)
+                sent = ftp.UseMySocketUpload(zipPath)
+            End Using
+        Catch ex As Net.Sockets.SocketException
+            sent = False
+        End Try
+        If sent AndAlso withPhotos Then Array.ForEach(photos, AddressOf IO.File.Delete)
+        Dim result As New news With {.newsId = newsId, .uploadState = If(sent, newsState.Uploaded_No_Image, newsState.UploadFailed)}
+        result.SendFinish()
+        Return sent
+    End Function
 
     Private Sub btNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btNew.Click
         ShowEditor(0)

@@ -278,9 +278,9 @@ Public Class fmNewsEditv2
 
                     rowIdx = gvImageList.Rows.Add()
                     If fIdx < 0 Then fIdx = rowIdx
-                    ' Image.FromFile keeps the file open while the Bitmap lives. It is loaded from
-                    ' the workspace copy so the unpack copy stays free to be rewritten.
-                    gvImageList.Rows(rowIdx).Cells(0).Value = Image.FromFile(desti)
+                    ' The thumbnail is read from the workspace copy's bytes, so no copy is held open
+                    ' and the unpack copy stays free to be rewritten.
+                    gvImageList.Rows(rowIdx).Cells(0).Value = Image.FromStream(New MemoryStream(File.ReadAllBytes(desti)))
                     gvImageList.Rows(rowIdx).Cells(1).Value = imgData.imgId
 
                 End If
@@ -931,7 +931,7 @@ Public Class fmNewsEditv2
                 ' A row is added even when the thumbnail file is missing, leaving a blank image
                 ' cell so row order still matches the stored images.
                 If System.IO.File.Exists(fn) Then
-                    gvImageList.Rows(rowIdx).Cells(0).Value = Image.FromFile(fn)
+                    gvImageList.Rows(rowIdx).Cells(0).Value = Image.FromStream(New MemoryStream(File.ReadAllBytes(fn)))
                 End If
                 gvImageList.Rows(rowIdx).Cells(1).Value = row("imgId")
             Next

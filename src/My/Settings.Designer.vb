@@ -43,6 +43,24 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp.newspaper.example")>  _
+        Public ReadOnly Property FtpServer() As String
+            Get
+                Return CType(Me("FtpServer"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("21")>  _
+        Public ReadOnly Property FtpPort() As Integer
+            Get
+                Return CType(Me("FtpPort"),Integer)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -20,14 +20,15 @@ Friend Class ExifTags
     Private ReadOnly bigEndian As Boolean
 
     ''' <summary>
-    ''' Reads the tags and the size, then lets the file go. (Mono gives EXIF tags only to
-    ''' Image.FromFile.)
+    ''' Reads the tags and the size, then lets the file go. Mono gives EXIF tags only to
+    ''' Image.FromFile, whose native loader takes the path as it is: a backslash the program meant
+    ''' as a separator becomes this system's separator there.
     ''' </summary>
     Public Sub New(path As String)
         Dim head As String = Encoding.ASCII.GetString(File.ReadAllBytes(path))
         Dim exifAt As Integer = head.IndexOf("Exif" & ChrW(0) & ChrW(0))
         bigEndian = exifAt >= 0 AndAlso head.Substring(exifAt + 6, 2) = "MM"
-        Using img As Image = Image.FromFile(path)
+        Using img As Image = Image.FromFile(path.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Size = img.Size
             For Each item As PropertyItem In img.PropertyItems
                 Dim name As String = Nothing
