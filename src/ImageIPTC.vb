@@ -794,6 +794,8 @@ Public Class ImageIPTC
             End If
 
             _Credit = row("Credit")
+            _JPEGQuality = row("JPEGQuality")
+            _Keywords = row("Keywords")
             Return True
         Else
             Return False

@@ -115,6 +115,7 @@ Public Class EditorTests
             Assert.True(stored.Load())
             Assert.Equal("台北街頭的黃昏", stored.Caption)
             Assert.Equal("15007001", stored.Category.Value)
+            Assert.Equal("台北,街頭", stored.Keywords)
             Assert.Equal("範例新聞", stored.Source)
         End Using
     End Sub
