@@ -64,7 +64,7 @@ Public Class fmList
         Dim unpackPath As String = String.Format("{0}\unpack\{1}", usr.savePath, newsId)
         Dim zipName As String = String.Format("{0}_{1}.zip", newsId, version)
         Dim zipPath As String = String.Format("{0}\{1}", usr.savePath, zipName)
-        Dim withPhotos As Boolean = (sendType And sendType.SendImageOnly) <> 0
+        Dim withPhotos As Boolean = (sendType And NewsEdit.sendType.SendImageOnly) <> 0
         Dim photos() As String = IO.Directory.GetFiles(unpackPath, "*.jpg")
         ' ZipDir adds to an archive that is already there.
         If IO.File.Exists(zipPath) Then IO.File.Delete(zipPath)

@@ -30,6 +30,15 @@ Public Class ListTests
     End Sub
 
     <Fact>
+    Public Sub FirstRunLeftWithoutAProfileCloses()
+        WhenShown(Function(f) TypeOf f Is fmSetting, Sub(f) f.Close())
+        Using list As New fmList
+            list.Show()
+            Assert.False(list.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ListShowsLiveArticlesNewestFirst()
         AddNews(261215001, "第一則")
         AddNews(261215002, "第二則")
