@@ -184,7 +184,9 @@ Public Class fmTest
 
     Private Sub btRight_Click(sender As Object, e As EventArgs) Handles btRight.Click
         ' Rotate270 is a quarter turn counterclockwise, matching this button's turn-left caption.
-        ' Only the preview turns; aiImage, which btSave_Click writes, is untouched.
+        ' Only the preview turns; aiImage, which btSave_Click writes, is untouched. A copy is
+        ' turned, since libgdiplus aborts on an in-place turn of the JPEG the box has drawn.
+        pbImage.Image = New Bitmap(pbImage.Image)
         pbImage.Image.RotateFlip(RotateFlipType.Rotate270FlipNone)
         ' RotateFlip changes the bitmap in place, so the box has to be repainted by hand.
         pbImage.Refresh()
@@ -192,6 +194,7 @@ Public Class fmTest
 
     Private Sub btLeft_Click(sender As Object, e As EventArgs) Handles btLeft.Click
         ' A quarter turn clockwise, matching this button's turn-right caption.
+        pbImage.Image = New Bitmap(pbImage.Image)
         pbImage.Image.RotateFlip(RotateFlipType.Rotate90FlipNone)
         pbImage.Refresh()
     End Sub
