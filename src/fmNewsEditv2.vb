@@ -78,8 +78,12 @@ Public Class fmNewsEditv2
 
 #Region " 新聞稿 "
     Public Sub BindTextKeyDownEvent()
+        ' Each load binds again, so the handler is taken off first and stays attached once.
+        RemoveHandler txtContent.KeyDown, AddressOf TextBox_KeyDown
         AddHandler txtContent.KeyDown, AddressOf TextBox_KeyDown
+        RemoveHandler txtTitleMain.KeyDown, AddressOf TextBox_KeyDown
         AddHandler txtTitleMain.KeyDown, AddressOf TextBox_KeyDown
+        RemoveHandler txtNote.KeyDown, AddressOf TextBox_KeyDown
         AddHandler txtNote.KeyDown, AddressOf TextBox_KeyDown
     End Sub
     Private Sub btSave_Click(sender As Object, e As EventArgs) Handles btSave.Click
@@ -164,8 +168,11 @@ Public Class fmNewsEditv2
 
     End Sub
     Public Sub BindTextChangedEvent()
+        RemoveHandler txtTitleMain.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtTitleMain.TextChanged, AddressOf TextBox_TextChanged
+        RemoveHandler txtNote.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtNote.TextChanged, AddressOf TextBox_TextChanged
+        RemoveHandler txtContent.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtContent.TextChanged, AddressOf TextBox_TextChanged
     End Sub
     Private Sub TextBox_TextChanged(sender As Object, e As EventArgs)
@@ -333,6 +340,7 @@ Public Class fmNewsEditv2
         Dim _imgId As String = gvImageList.Rows(idx).Cells(1).Value
         Dim img As Bitmap = gvImageList.Rows(idx).Cells(0).Value
         Dim savePath As String
+        IsIPTCChanged = False
         nowImgData = New newsImage(_imgId)
 
         If nowImgData.FindData Then ' 資料來源
@@ -386,6 +394,9 @@ Public Class fmNewsEditv2
             MsgBox("無資料被刪除")
             Exit Sub
         End If
+        ' The unpack copy goes too, so the next post neither counts nor sends the removed photo.
+        Dim unpackFile As String = String.Format("{0}\unpack\{1}\{2}.jpg", savePath, dImage.newsId, dImage.imgId)
+        If File.Exists(unpackFile) Then File.Delete(unpackFile)
         ' 更新計數器
         Dim dNews As New news
         dNews.newsId = dImage.newsId
@@ -431,6 +442,7 @@ Public Class fmNewsEditv2
             ' The IPTC tags are written into the unpack file only after the database update
             ' succeeds.
             SaveIPTC2Image()
+            IsIPTCChanged = False
             txtImageUpdate.Text = Str2Time(data.imgUpdateTime)
             btRemoveImage.Enabled = True
             btImageCancel.Enabled = False
@@ -444,8 +456,11 @@ Public Class fmNewsEditv2
 
     End Sub
     Public Sub BindImageTextKeyDownEvent()
+        RemoveHandler txtImageTitle.KeyDown, AddressOf TextBox_KeyDown
         AddHandler txtImageTitle.KeyDown, AddressOf TextBox_KeyDown
+        RemoveHandler txtImageDesc.KeyDown, AddressOf TextBox_KeyDown
         AddHandler txtImageDesc.KeyDown, AddressOf TextBox_KeyDown
+        RemoveHandler txtImageNote.KeyDown, AddressOf TextBox_KeyDown
         AddHandler txtImageNote.KeyDown, AddressOf TextBox_KeyDown
     End Sub
     Private Sub Img_TextChanged(sender As Object, e As EventArgs) Handles txtImageTitle.TextChanged, txtImageDesc.TextChanged, txtImageNote.TextChanged
@@ -475,6 +490,7 @@ Public Class fmNewsEditv2
     Private Sub btImageCancel_Click(sender As Object, e As EventArgs) Handles btImageCancel.Click
         If AskBox("是否確定放棄修改內容", btImageCancel) <> MsgBoxResult.Yes Then Exit Sub
         If AskBox("再次確定放棄修改內容", btImageCancel) <> MsgBoxResult.Yes Then Exit Sub
+        IsIPTCChanged = False
         txtImageTitle.Text = nowImgData.imgTitle
         txtImageDesc.Text = nowImgData.imgDesc
         txtImageNote.Text = nowImgData.imgNote
@@ -562,6 +578,8 @@ Public Class fmNewsEditv2
             MsgBox("無資料被刪除")
             Exit Sub
         End If
+        Dim unpackFile As String = String.Format("{0}\unpack\{1}\{2}.bin", savePath, nowAttData.newsId, nowAttData.attId)
+        If File.Exists(unpackFile) Then File.Delete(unpackFile)
         Dim idx As Integer = gvAttList.SelectedCells(0).RowIndex
         gvAttList.Rows.Remove(gvAttList.Rows(idx))
         Dim rowCount As Integer = gvAttList.RowCount
@@ -612,6 +630,8 @@ Public Class fmNewsEditv2
         dOld.attUpdateTime = nowTimeStr()
 
         If dOld.Update Then ' 通知使用者資料動作成功
+            nowAttData = dOld
+            txtAttUpdateTime.Text = Str2Time(dOld.attUpdateTime)
             btAttAdd.Enabled = True
             btAttDel.Enabled = True
             btAttCancel.Enabled = False
@@ -862,8 +882,10 @@ Public Class fmNewsEditv2
     End Sub
 
     Public Function newsUpdate(ByVal _newsId As Integer) As Boolean
-        nowNewsData = New news(_newsId)
-        If Not nowNewsData.FindData Then Return False
+        ' An id that is not found leaves the shown article and its data as they are.
+        Dim found As New news(_newsId)
+        If Not found.FindData Then Return False
+        nowNewsData = found
         '(1) 顯示內容
         txtNewsId.Text = nowNewsData.newsId
         txtTitleMain.Text = nowNewsData.titleMain
