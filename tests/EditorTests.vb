@@ -19,6 +19,15 @@ Public Class EditorTests
         Return f.txtImgId.Text
     End Function
 
+    Private Function AddAttachment(f As fmNewsEditv2) As String
+        Dim doc = Path.Combine(Folder, "資料.txt")
+        File.WriteAllText(doc, "附件")
+        f.tcGroup.SelectedTab = f.tpFiles
+        ChooseFile(doc)
+        f.btAttAdd.PerformClick()
+        Return f.txtAttId.Text
+    End Function
+
     <Fact>
     Public Sub ArticleIsSavedReloadedAndPaged()
         Dim newsId As Integer
@@ -141,13 +150,8 @@ Public Class EditorTests
 
     <Fact>
     Public Sub AttachmentIsAddedSavedAndDeleted()
-        Dim doc = Path.Combine(Folder, "資料.txt")
-        File.WriteAllText(doc, "附件")
         Using f = NewArticle("有附件")
-            f.tcGroup.SelectedTab = f.tpFiles
-            ChooseFile(doc)
-            f.btAttAdd.PerformClick()
-            Dim attId As String = f.txtAttId.Text
+            Dim attId = AddAttachment(f)
             Assert.Equal(Now.ToString("yyyyMM") & "0001", attId)
             Assert.Equal("資料.txt", f.txtAttName.Text)
             Assert.True(File.Exists(String.Format("{0}\unpack\{1}\{2}.bin", (New userInfo).savePath, f.txtNewsId.Text, attId)))
@@ -199,5 +203,98 @@ Public Class EditorTests
         copy.LoadFromFile(dir & "\001.jpg")
         Assert.Equal("新的圖說", copy.FFO_Caption)
         Assert.Equal("Canon", copy.ExifValueByName("make"))
+    End Sub
+
+    <Fact>
+    Public Sub PagingBeforeTheFirstArticleKeepsItForCancel()
+        AddProfile()
+        Dim first = AddNews(261215001, "第一則")
+        Using f As New fmNewsEditv2
+            f.newsUpdate(first.newsId)
+            f.Show()
+            f.btNewsPrev.PerformClick()
+            f.txtContent.Text &= "改"
+            ConfirmAsk(2)
+            f.btCancel.PerformClick()
+            Assert.Equal("第一則", f.txtTitleMain.Text)
+            Assert.Equal("內容", f.txtContent.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AltOnePastesOneCommaAfterPaging()
+        AddProfile()
+        AddNews(261215001, "第一則")
+        AddNews(261215002, "第二則")
+        Using f As New fmNewsEditv2
+            f.newsUpdate(261215001)
+            f.Show()
+            f.btNewsNext.PerformClick()
+            f.btNewsPrev.PerformClick()
+            Raise(f.txtContent, "OnKeyDown", New KeyEventArgs(Keys.Alt Or Keys.D1))
+            Assert.Equal(1, f.txtContent.Text.Count(Function(c) c = "，"c))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelAfterAnAttachmentSaveKeepsTheSavedText()
+        Using f = NewArticle("附件存檔")
+            Dim attId = AddAttachment(f)
+            f.txtAttDesc.Text = "受訪者資料"
+            f.btAttSave.PerformClick()
+            Assert.Equal(f.Str2Time((New newsAttach(attId)).attUpdateTime), f.txtAttUpdateTime.Text)
+            f.txtAttDesc.Text = "改過"
+            ConfirmAsk(2)
+            f.btAttCancel.PerformClick()
+            Assert.Equal("受訪者資料", f.txtAttDesc.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelledIptcEditLeavesThePhotoUnchanged()
+        Using f = NewArticle("IPTC")
+            AddPhoto(f, False)
+            Raise(f.pgIPTC, "OnPropertyValueChanged", New PropertyValueChangedEventArgs(Nothing, Nothing))
+            Assert.False(f.btRemoveImage.Enabled)
+            ConfirmAsk(2)
+            f.btImageCancel.PerformClick()
+            Assert.True(f.btRemoveImage.Enabled)
+            Assert.False(f.btImageCancel.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemovedPhotoAndAttachmentLeaveTheUnpackFolder()
+        Using f = NewArticle("移除")
+            AddPhoto(f, False)
+            ConfirmAsk(2)
+            f.btRemoveImage.PerformClick()
+            AddAttachment(f)
+            ConfirmAsk(2)
+            f.btAttDel.PerformClick()
+            Assert.Empty(Directory.GetFiles(String.Format("{0}\unpack\{1}", (New userInfo).savePath, f.txtNewsId.Text)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhotoToolTurnsThePhotoBothWays()
+        Dim photo = MakePhoto(Path.Combine(Folder, "turn.jpg"), False)
+        Using f As New fmTest
+            f.Show()
+            Dim loaded As Boolean
+            AddHandler f.pbImage.LoadCompleted, Sub() loaded = True
+            ChooseFile(photo)
+            ClickOn(f.pbImage)
+            Dim waited = Stopwatch.StartNew()
+            While Not loaded AndAlso waited.ElapsedMilliseconds < 5000
+                Application.DoEvents()
+            End While
+            f.Refresh()
+            f.btRight.PerformClick()
+            Assert.Equal({48, 64}, {f.pbImage.Image.Width, f.pbImage.Image.Height})
+            f.btLeft.PerformClick()
+            Assert.Equal({64, 48}, {f.pbImage.Image.Width, f.pbImage.Image.Height})
+            Assert.Equal(photo, f.pbImage.ImageLocation)
+        End Using
     End Sub
 End Class

@@ -40,7 +40,12 @@ Public Module Ui
 
     ''' <summary>A click on a control that has no PerformClick.</summary>
     Public Sub ClickOn(c As Control)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        Raise(c, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Raises an event of a control through its protected On… method, as the user's action does.</summary>
+    Public Sub Raise(c As Control, method As String, e As EventArgs)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
     End Sub
 
     Private Function Controls(parent As Control) As IEnumerable(Of Control)
