@@ -443,6 +443,7 @@ Public Class fmNewsEditv2
             ' succeeds.
             SaveIPTC2Image()
             IsIPTCChanged = False
+            nowImgData = data
             txtImageUpdate.Text = Str2Time(data.imgUpdateTime)
             btRemoveImage.Enabled = True
             btImageCancel.Enabled = False
@@ -494,12 +495,13 @@ Public Class fmNewsEditv2
         txtImageTitle.Text = nowImgData.imgTitle
         txtImageDesc.Text = nowImgData.imgDesc
         txtImageNote.Text = nowImgData.imgNote
+        ' As in ApplyImage, the IPTC caption and headline are shown before the buttons are reset.
+        GetImageIPTC()
         btRemoveImage.Enabled = True
         btImageCancel.Enabled = False
         btImageSave.Enabled = False
         btPrev.Enabled = True
         btNext.Enabled = True
-        GetImageIPTC()
         Dim idx As Integer = gvImageList.SelectedCells(0).RowIndex
         If idx = 0 Then btPrev.Enabled = False
         If idx + 1 = gvImageList.RowCount Then btNext.Enabled = False
