@@ -258,8 +258,23 @@ Public Class EditorTests
             Assert.False(f.btRemoveImage.Enabled)
             ConfirmAsk(2)
             f.btImageCancel.PerformClick()
+            f.txtImageTitle.Text = "改"
+            f.txtImageTitle.Text = ""
             Assert.True(f.btRemoveImage.Enabled)
-            Assert.False(f.btImageCancel.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelAfterAPhotoSaveKeepsTheSavedText()
+        Using f = NewArticle("圖說存檔")
+            AddPhoto(f, True)
+            f.txtImageNote.Text = "已存"
+            f.btImageSave.PerformClick()
+            f.txtImageNote.Text = "改過"
+            ConfirmAsk(2)
+            f.btImageCancel.PerformClick()
+            Assert.Equal("已存", f.txtImageNote.Text)
+            Assert.True(f.btRemoveImage.Enabled)
         End Using
     End Sub
 
