@@ -32,10 +32,23 @@ Public Module Ui
                   Sub(f)
                       Dim all = Controls(f)
                       Dim types = all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDownList)
+                      LetThumbnailsFinish()
                       types.SelectedIndex = types.Items.Count - 1
+                      LetThumbnailsFinish()
                       all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
                       all.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                   End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Mono's file dialog makes the thumbnails of a folder's photos on a thread that holds a lock while it
+    ''' waits for this one; a new listing or Open waits for that lock, and hangs if the thread is still at work.
+    ''' </summary>
+    Private Sub LetThumbnailsFinish()
+        Dim waited = Stopwatch.StartNew()
+        While waited.ElapsedMilliseconds < 300
+            Application.DoEvents()
+        End While
     End Sub
 
     ''' <summary>A click on a control that has no PerformClick.</summary>
