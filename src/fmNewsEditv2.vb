@@ -377,6 +377,7 @@ Public Class fmNewsEditv2
         If idx = 0 Then btPrev.Enabled = False
         If idx + 1 = gvImageList.RowCount Then btNext.Enabled = False
         If gvImageList.RowCount = 0 Then btRemoveImage.Enabled = False
+        gvImageList.ClearSelection()
         gvImageList.Rows(idx).Selected = True
     End Sub
 
@@ -564,6 +565,7 @@ Public Class fmNewsEditv2
                 End If
             Next
             If fIdx > -1 Then
+                gvAttList.ClearSelection()
                 gvAttList.Rows(fIdx).Selected = True
                 ApplyAtt()
             End If

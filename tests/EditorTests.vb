@@ -312,4 +312,31 @@ Public Class EditorTests
             Assert.Equal(photo, f.pbImage.ImageLocation)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PhotoPagingAndRemovalFollowTheShownPhoto()
+        Using f = NewArticle("三張照片")
+            Dim ids = {AddPhoto(f, False), AddPhoto(f, False), AddPhoto(f, False)}
+            f.btPrev.PerformClick()
+            f.btPrev.PerformClick()
+            f.btNext.PerformClick()
+            f.btNext.PerformClick()
+            Assert.Equal(ids(2), f.txtImgId.Text)
+            f.btPrev.PerformClick()
+            ConfirmAsk(2)
+            f.btRemoveImage.PerformClick()
+            Assert.Equal({ids(0), ids(2)}, f.gvImageList.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletingANewAttachmentKeepsTheEarlierOneListed()
+        Using f = NewArticle("兩個附件")
+            Dim first = AddAttachment(f)
+            AddAttachment(f)
+            ConfirmAsk(2)
+            f.btAttDel.PerformClick()
+            Assert.Equal({first}, f.gvAttList.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)))
+        End Using
+    End Sub
 End Class
