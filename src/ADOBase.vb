@@ -29,29 +29,38 @@ Public Class ADOBase
     Public Function GetTable(ByVal SQL As String) As ADOTable
         Dim t As New ADOTable
         Conn.Open()
-        Comm.Connection = Conn
-        Comm.CommandText = SQL
-        t.Load(Comm.ExecuteReader())
-        Conn.Close()
+        Try
+            Comm.Connection = Conn
+            Comm.CommandText = SQL
+            t.Load(Comm.ExecuteReader())
+        Finally
+            Conn.Close()
+        End Try
 
         Return t
     End Function
     Public Function GetScalar(ByVal SQL As String) As String
         Dim rtn As String
         Conn.Open()
-        Comm.Connection = Conn
-        Comm.CommandText = SQL
-        rtn = Comm.ExecuteScalar()
-        Conn.Close()
+        Try
+            Comm.Connection = Conn
+            Comm.CommandText = SQL
+            rtn = Comm.ExecuteScalar()
+        Finally
+            Conn.Close()
+        End Try
         Return rtn
     End Function
     Public Function GetRow(ByVal SQL As String) As ADORow
         Dim t As New ADOTable
         Conn.Open()
-        Comm.Connection = Conn
-        Comm.CommandText = SQL
-        t.Load(Comm.ExecuteReader())
-        Conn.Close()
+        Try
+            Comm.Connection = Conn
+            Comm.CommandText = SQL
+            t.Load(Comm.ExecuteReader())
+        Finally
+            Conn.Close()
+        End Try
         If t.FindData Then
             Return t.Rows(0)
         Else
@@ -64,10 +73,13 @@ Public Class ADOBase
     Public Function GetRun(ByVal SQL As String) As Boolean
         Dim it As Int32 = -1
         Conn.Open()
-        Comm.Connection = Conn
-        Comm.CommandText = SQL
-        it = Comm.ExecuteNonQuery()
-        Conn.Close()
+        Try
+            Comm.Connection = Conn
+            Comm.CommandText = SQL
+            it = Comm.ExecuteNonQuery()
+        Finally
+            Conn.Close()
+        End Try
 
         If it > 0 Then
             Return True
@@ -79,15 +91,19 @@ Public Class ADOBase
         Dim lastid As Integer = 0
         Dim Value As Integer
         Conn.Open()
-        Comm.Connection = Conn
-        Comm.CommandText = SQL
-        lastid = Comm.ExecuteNonQuery()
-        Value = 0
-        If lastid > 0 Then
-            If db_type = "DBF" Then Comm.CommandText = "GETAUTOINCVALUE(0)" Else Comm.CommandText = "select last_insert_id()"
-            Value = Comm.ExecuteScalar()
-        End If
-        Conn.Close()
+        Try
+            Comm.Connection = Conn
+            Comm.CommandText = SQL
+            lastid = Comm.ExecuteNonQuery()
+            Value = 0
+            If lastid > 0 Then
+                ' SQL Server Compact gives the new identity through @@IDENTITY.
+                If db_type = "DBF" Then Comm.CommandText = "GETAUTOINCVALUE(0)" Else Comm.CommandText = "SELECT @@IDENTITY"
+                Value = Comm.ExecuteScalar()
+            End If
+        Finally
+            Conn.Close()
+        End Try
 
         Return Value
     End Function
@@ -121,7 +137,7 @@ Public Class ADOTable
     Inherits DataTable
     Private first_load As Boolean = False
     Private Index As Integer = 0
-    Private Rs_EOF As Boolean = True
+    Private Rs_EOF As Boolean = False
     ''' <summary>
     ''' Rows built for this table are ADORow, which lets GetRow return Rows(0) as an ADORow.
     ''' </summary>
@@ -139,12 +155,13 @@ Public Class ADOTable
     End Property
     Public ReadOnly Property EOF() As Boolean
         Get
-            Return Rs_EOF
+            ' A table with no rows is at its end from the start.
+            Return Rs_EOF OrElse Not FindData
         End Get
     End Property
     Public Sub MoveNext()
         index += 1
-        If index >= Rows.Count Then Rs_EOF = False
+        If index >= Rows.Count Then Rs_EOF = True
     End Sub
     ''' <summary>
     ''' Reads the row at the cursor; DBNull becomes "". With no rows, Rows(Index) throws, so check

@@ -44,8 +44,9 @@ Public Class MyFTP
         Do
             c = Receive(bytes, bytes.Length, SocketFlags.None)
             re &= Text.Encoding.UTF8.GetString(bytes, 0, c)
-
-        Loop While c >= bufferSize
+            ' A reply whose length is a multiple of the buffer ends with its line break, not with a
+            ' short read.
+        Loop While c >= bufferSize AndAlso Not re.EndsWith(vbLf)
 
         Return New MyMsg(re)
     End Function
@@ -127,26 +128,28 @@ Public Class MyFTP
 
                     Case "150"
                     Case Else
+                        _socket.Close()
                         Return False
                 End Select
-                Dim fileinfo As Stream = File.Open(fileFullPath, FileMode.Open)
+                Using fileinfo As Stream = File.Open(fileFullPath, FileMode.Open)
 
-                Dim fileSize As Long = fileinfo.Length
-                Dim bufferSize As Integer = 2048
-                Dim bytes As Byte() = New Byte(bufferSize - 1) {}
-                Dim c As Integer = 0
-                Dim tempSize As Long = 0
-                Do
+                    Dim fileSize As Long = fileinfo.Length
+                    Dim bufferSize As Integer = 2048
+                    Dim bytes As Byte() = New Byte(bufferSize - 1) {}
+                    Dim c As Integer = 0
+                    Dim tempSize As Long = 0
+                    Do
 
-                    Array.Clear(bytes, 0, bufferSize)
-                    c = fileinfo.Read(bytes, 0, bufferSize)
-                    _socket.Send(bytes, c, SocketFlags.None)
+                        Array.Clear(bytes, 0, bufferSize)
+                        c = fileinfo.Read(bytes, 0, bufferSize)
+                        _socket.Send(bytes, c, SocketFlags.None)
 
-                    tempSize += c
-                    RaiseEvent nowStep(tempSize, fileSize)
+                        tempSize += c
+                        RaiseEvent nowStep(tempSize, fileSize)
 
-                Loop While c <> 0
-                fileinfo.Close()
+                    Loop While c <> 0
+                    fileinfo.Close()
+                End Using
                 If _socket.Connected Then
                     _socket.Close()
                 End If
@@ -223,9 +226,10 @@ Public Class MyFTP
                     Case "125"
                     Case "150"
                     Case Else
+                        _socket.Close()
                         Return False
                 End Select
-                Dim _fileStream As Stream = File.Open(targetSaveFullPath, FileMode.OpenOrCreate)
+                Dim _fileStream As Stream = File.Open(targetSaveFullPath, FileMode.Create)
 
                 Dim _fileSize As Long = fSize
                 Dim bufferSize As Integer = 2048
@@ -249,8 +253,11 @@ Public Class MyFTP
                 Select Case _myMsg.code
                     Case "226"
                     Case "250"
+                    Case Else
+                        Return False
                 End Select
-
+            Case Else
+                Return False
         End Select
         SendCmd("QUIT")
         If Connected Then
@@ -263,29 +270,31 @@ Public Class MyFTP
     Public Function Upload(fileFullPath As String) As Boolean
         RaiseEvent OpenFileBegin()
 
-        Dim fileinfo As FileStream = File.Open(fileFullPath, FileMode.Open)
+        Using fileinfo As FileStream = File.Open(fileFullPath, FileMode.Open)
 
-        RaiseEvent OpenFileEnd()
-        Dim fileSize As Long = fileinfo.Length
-        Dim bufferSize As Integer = 2048
-        Dim bytes As Byte() = New Byte(bufferSize - 1) {}
-        Dim c As Long = 0
-        Dim tempSize As Long = 0
+            RaiseEvent OpenFileEnd()
+            Dim fileSize As Long = fileinfo.Length
+            Dim bufferSize As Integer = 2048
+            Dim bytes As Byte() = New Byte(bufferSize - 1) {}
+            Dim c As Long = 0
+            Dim tempSize As Long = 0
 
 
-        Dim ftpRequest As FtpWebRequest = WebRequest.Create(String.Format("ftp://{0}/{1}/{2}", ftpUrl, userId, fileName))
-        ftpRequest.Method = Net.WebRequestMethods.Ftp.UploadFile
-        ftpRequest.Credentials = userInfo
-        Dim ftpStream As Stream = ftpRequest.GetRequestStream()
+            Dim ftpRequest As FtpWebRequest = WebRequest.Create(String.Format("ftp://{0}/{1}/{2}", ftpUrl, userId, fileName))
+            ftpRequest.Method = Net.WebRequestMethods.Ftp.UploadFile
+            ftpRequest.Credentials = userInfo
+            Using ftpStream As Stream = ftpRequest.GetRequestStream()
 
-        Do
-            c = fileinfo.Read(bytes, 0, bytes.Length)
-            ftpStream.Write(bytes, 0, CInt(c))
-            tempSize += c
-            RaiseEvent nowStep(tempSize, fileSize)
-        Loop While c >= bufferSize
-        ftpStream.Close()
-        fileinfo.Close()
+                Do
+                    c = fileinfo.Read(bytes, 0, bytes.Length)
+                    ftpStream.Write(bytes, 0, CInt(c))
+                    tempSize += c
+                    RaiseEvent nowStep(tempSize, fileSize)
+                Loop While c >= bufferSize
+                ftpStream.Close()
+            End Using
+            fileinfo.Close()
+        End Using
         Return True
     End Function
 
@@ -322,8 +331,9 @@ Public Class MyMsg
     End Property
     Public Sub New(result As String)
         Dim spaceIndex = result.IndexOf(" ")
-        _code = result.Substring(0, 3)
-        _desc = result.Substring(3)
+        ' Left and Mid give what there is of a reply cut short by a closed connection.
+        _code = Left(result, 3)
+        _desc = Mid(result, 4)
     End Sub
 End Class
 

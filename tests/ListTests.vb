@@ -85,6 +85,21 @@ Public Class ListTests
     End Sub
 
     <Fact>
+    Public Sub TableIsWalkedToItsEndAndAnInsertGivesItsId()
+        Dim db As New NewsEditDB
+        Dim t = db.GetTable("SELECT CateNo FROM IPTCCategory WHERE CateNo like '15%' ORDER BY CateNo")
+        Dim codes As New List(Of String)
+        Do Until t.EOF
+            codes.Add(t.GetStr("CateNo"))
+            t.MoveNext()
+        Loop
+        Assert.Equal({"15000000", "15007000", "15007001"}, codes)
+        Assert.True(db.GetTable("SELECT CateNo FROM IPTCCategory WHERE CateNo = 'none'").EOF)
+
+        Assert.Equal(261215009, db.GetLastID("INSERT INTO news(newsId, titleMain) VALUES(261215009, '新的')"))
+    End Sub
+
+    <Fact>
     Public Sub XmlPackageCarriesTheArticleItsImageAndTheProfile()
         AddProfile()
         Dim n = AddNews(261215001, "標題 <A&B>")

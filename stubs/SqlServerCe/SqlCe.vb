@@ -39,7 +39,8 @@ Namespace System.Data.SqlServerCe
         Inherits SqliteCommand
 
         ''' <summary>
-        ''' SQL CE's "SELECT top(n) ..." reaches SQLite as "SELECT ... LIMIT n".
+        ''' SQL CE's "SELECT top(n) ..." reaches SQLite as "SELECT ... LIMIT n", and its
+        ''' "SELECT @@IDENTITY" as SQLite's last_insert_rowid().
         ''' </summary>
         Public Overrides Property CommandText As String
             Get
@@ -49,6 +50,7 @@ Namespace System.Data.SqlServerCe
                 If value IsNot Nothing Then
                     Dim m As Match = Regex.Match(value, "^\s*SELECT\s+top\s*\(\s*(\d+)\s*\)(.*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
                     If m.Success Then value = String.Format("SELECT{0} LIMIT {1}", m.Groups(2).Value, m.Groups(1).Value)
+                    If Regex.IsMatch(value, "^\s*SELECT\s+@@IDENTITY\s*$", RegexOptions.IgnoreCase) Then value = "SELECT last_insert_rowid()"
                 End If
                 MyBase.CommandText = value
             End Set
