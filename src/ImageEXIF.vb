@@ -252,6 +252,10 @@ Public Class ImageEXIF
     <DisplayName("白平衡模式")> _
     Public Property Lightsource() As String
         Get
+            ' Nothing shows as an empty cell, as in Flash; as a number it would read as 0.
+            If _lightsource Is Nothing Then
+                Return ""
+            End If
             Dim lightsourceValue As String = _lightsource
             Dim name As String = ""
             ' This is a numeric comparison, as in Exposureprogram, so non-numeric text throws
@@ -438,9 +442,12 @@ Public Class ImageEXIF
                 If FlashRedeye = True Then
                     tmp += ", 紅眼"
                 End If
+                ' Without a mode the parts start with a separator, so 7 gives "7, 有反射光".
+                tmp = tmp.TrimStart(","c, " "c)
             End If
 
-            Return String.Format("{0}, {1}", _flash, tmp)
+            ' A fired flash with no named part, such as 1, shows its number alone.
+            Return String.Format("{0}, {1}", _flash, tmp).TrimEnd(","c, " "c)
         End Get
         Set(ByVal value As String)
             _flash = value
@@ -520,14 +527,15 @@ Class ResolutionConverter
         End If
 
         Dim Unit As String = o.Unit
-        Select Case o.Unit
+        ' o.Unit is already labelled, such as "2, 英吋", so its leading number picks the name.
+        Select Case Val(o.Unit)
             Case 2
                 Unit = "英吋"
             Case 3
                 Unit = "公分"
         End Select
 
-        Return String.Format("{0}, {1}, {2}", o.X, o.Y, o.Unit)
+        Return String.Format("{0}, {1}, {2}", o.X, o.Y, Unit)
     End Function
 
     Public Overrides Function GetPropertiesSupported(ByVal context As System.ComponentModel.ITypeDescriptorContext) As Boolean

@@ -469,9 +469,9 @@ Public Class ImageIPTC
                 ' Because every line ends with vbCr, the split yields a trailing empty element.
                 ' Seven complete lines give eight elements, and indexes 0 to 6 hold the data.
                 vs = v.Split(vbCr)
-                ' Input with fewer lines is ignored as a whole, so every field keeps its previous
-                ' value.
-                If vs.Count >= 7 Then
+                ' Input with fewer lines, or with an empty seventh line, is ignored as a whole, so
+                ' every field keeps its previous value.
+                If vs.Count >= 7 AndAlso vs(6) <> "" Then
 
                     ' An empty field is written as "0%%%0", and the flag 0 decodes it back to "".
                     _ManuSctipt = SetSpecialInstructions(vs(1))

@@ -764,9 +764,8 @@ Public Class fmNewsEditv2
             .JPEGQuality = iptc.JPEGQuality
             .FFO_KeywordsClear() '清空原有資料
             ' Keywords are kept as one comma-joined string, built in GetIPTC. A keyword that
-            ' contains a comma is split into two here. An empty string still yields one empty
-            ' keyword.
-            Dim arr = iptc.Keywords.Split(","c)
+            ' contains a comma is split into two here. An empty string yields no keyword.
+            Dim arr = iptc.Keywords.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
             For Each x In arr
                 .FFO_KeywordsAdd(x)
             Next

@@ -760,9 +760,9 @@ Public Class fmNewsEditv3
             .JPEGQuality = iptc.JPEGQuality
 
             .FFO_KeywordsClear()
-            ' This reverses the comma join in GetIPTC. An empty Keywords string splits into one
-            ' empty element, so one empty keyword is added. Items are not trimmed.
-            Dim txtKeywords() As String = iptc.Keywords.Split(","c)
+            ' This reverses the comma join in GetIPTC. Empty parts add no keyword, so an empty
+            ' Keywords string adds none. Items are not trimmed.
+            Dim txtKeywords() As String = iptc.Keywords.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
             For Each k As String In txtKeywords
                 .FFO_KeywordsAdd(k)
             Next

@@ -68,8 +68,8 @@ Public Class fmTest
             ' edited ones.
             .FFO_KeywordsClear()
             ' Mirrors the comma join in GetIPTC. Parts are not trimmed, so "a, b" adds " b" with
-            ' its space, and an empty string adds one empty keyword.
-            Dim aeWords() As String = iptc.Keywords.Split(","c)
+            ' its space; empty parts add no keyword.
+            Dim aeWords() As String = iptc.Keywords.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
             Dim aeWord As String
             For Each aeWord In aeWords
                 .FFO_KeywordsAdd(aeWord)
@@ -183,6 +183,8 @@ Public Class fmTest
     End Sub
 
     Private Sub btRight_Click(sender As Object, e As EventArgs) Handles btRight.Click
+        ' Nothing is shown before a photo is chosen or while it loads.
+        If pbImage.Image Is Nothing Then Exit Sub
         ' Rotate270 is a quarter turn counterclockwise, matching this button's turn-left caption.
         ' Only the preview turns; aiImage, which btSave_Click writes, is untouched. A copy is
         ' turned, since libgdiplus aborts on an in-place turn of the JPEG the box has drawn.
@@ -194,6 +196,7 @@ Public Class fmTest
 
     Private Sub btLeft_Click(sender As Object, e As EventArgs) Handles btLeft.Click
         ' A quarter turn clockwise, matching this button's turn-right caption.
+        If pbImage.Image Is Nothing Then Exit Sub
         pbImage.Image = New Bitmap(pbImage.Image)
         pbImage.Image.RotateFlip(RotateFlipType.Rotate90FlipNone)
         pbImage.Refresh()
@@ -207,6 +210,8 @@ Public Class fmTest
 
     '儲存圖片
     Private Sub btSave_Click(sender As Object, e As EventArgs) Handles btSave.Click
+        ' There is nothing to save before a photo is chosen.
+        If pbImage.ImageLocation = "" Then Exit Sub
         ' Blocks a second click while the copy is being written.
         btSave.Enabled = False
         Dim FileName As String = pbImage.ImageLocation

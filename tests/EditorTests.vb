@@ -94,6 +94,7 @@ Public Class EditorTests
             Assert.Equal("1/200", exif.Exposuretime)
             Assert.Equal(64, exif.Width)
             Assert.Equal(0, exif.PixelDimension.X)
+            Assert.Equal("300, 300, 英吋", ComponentModel.TypeDescriptor.GetConverter(exif.Resolution).ConvertToString(exif.Resolution))
         End Using
     End Sub
 
@@ -296,6 +297,10 @@ Public Class EditorTests
         Dim photo = MakePhoto(Path.Combine(Folder, "turn.jpg"), False)
         Using f As New fmTest
             f.Show()
+            f.btRight.PerformClick()
+            f.btLeft.PerformClick()
+            f.btSave.PerformClick()
+            Assert.True(f.btSave.Enabled)
             Dim loaded As Boolean
             AddHandler f.pbImage.LoadCompleted, Sub() loaded = True
             ChooseFile(photo)

@@ -82,7 +82,7 @@ Public Module Ui
         Run("convert", String.Format("-size 64x48 xc:skyblue ""{0}""", path))
         If tagged Then
             Run("exiftool", String.Format("-q -overwrite_original -Make=Canon -Model=""EOS 5D"" -Orientation#=6 " &
-                "-ExposureProgram#=3 -EXIF:Flash#=25 -ISO=400 -FNumber=2.8 -ExposureTime=1/200 -ResolutionUnit=inches " &
+                "-ExposureProgram#=3 -EXIF:Flash#=25 -ISO=400 -FNumber=2.8 -ExposureTime=1/200 -XResolution=300 -YResolution=300 -ResolutionUnit=inches " &
                 "-IPTC:CodedCharacterSet=UTF8 -IPTC:Caption-Abstract=台北街頭 -IPTC:Keywords=台北 -IPTC:Keywords=街頭 ""{0}""", path))
         End If
         Return path
