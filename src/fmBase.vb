@@ -108,6 +108,7 @@ Public Class fmBase
         Dim dpiX As Single, dpiY As Single
         dpiX = g.DpiX
         dpiY = g.DpiY
+        g.Dispose()
         Me.AutoScaleDimensions = New SizeF(dpiX, dpiY)
         Me.AutoScaleMode = Windows.Forms.AutoScaleMode.Dpi
         Me.PerformLayout()
@@ -121,6 +122,7 @@ Public Class fmBase
         Dim dpiX As Single, dpiY As Single
         dpiX = g.DpiX
         dpiY = g.DpiY
+        g.Dispose()
         ' Scales from the 96 DPI design base: at 144 DPI, 200x100 becomes 300x150.
         Return New Size(f.Width * (dpiX / 96), f.Height * (dpiY / 96))
     End Function

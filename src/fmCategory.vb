@@ -87,12 +87,14 @@ Public Class fmCategory
         cbCategoryProperty.Enabled = False
         cbCategorySub.Enabled = False
         Dim mainItem As ComboBoxItem = CType(cbCategoryMain.SelectedItem, ComboBoxItem)
-        ' The 2-character prefix also matches the main row, so it is listed too; quotes are
-        ' doubled to keep the value inside the SQL literal.
+        ' The 2-character prefix also matches the main row and the sub-level rows; the main row
+        ' is listed too. Quotes are doubled to keep the value inside the SQL literal.
         Dim SQL As String = String.Format("SELECT CateNo ,CateName FROM IPTCCategory WHERE CateNo like '{0}%' ORDER BY CateNo", mainItem.Value.Substring(0, 2).Replace("'", "''"))
         cbCategoryProperty.Items.Clear()
         Dim index As Integer = 0
         If SetComboBoxItems(SQL, Function(item As ComboBoxItem)
+                                     ' Sub-level codes belong to the next box, not this one.
+                                     If item.Value.Substring(5, 3) <> "000" Then Return -1
                                      Dim i As Integer = cbCategoryProperty.Items.Add(item)
                                      If item.Value.Substring(2, 3) = _value.Substring(2, 3) Then index = i
                                      Return i

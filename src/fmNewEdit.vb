@@ -104,8 +104,9 @@ Public Class fmNewEdit
     Public Function newsUpdate(ByVal _newsId As Integer) As Boolean
         Dim saveDir, imgFile As String
         Dim row As ADORow
-        nowNewsData = New news(_newsId)
-        If Not nowNewsData.FindData Then Return False
+        Dim found As New news(_newsId)
+        If Not found.FindData Then Return False
+        nowNewsData = found
 
         ' postDate is stored as yyyyMMdd, for example "20240306", and ParseExact throws on any
         ' other shape. btSave writes this same format.
@@ -133,6 +134,8 @@ Public Class fmNewEdit
             ' versionMain is raised on each publish, so the main title locks after the first
             ' publish.
             txtTitleMain.Enabled = False
+        Else
+            txtTitleMain.Enabled = True
         End If
 
         btDel.Enabled = True
@@ -179,7 +182,21 @@ Public Class fmNewEdit
             ' ApplyImage switches to the image tab, so this line must come after it to return to
             ' the news tab.
             tcGroup.SelectedIndex = 0
-
+        Else
+            ' As when the last image is removed, nothing of the previous article's image stays.
+            nowImgData = Nothing
+            txtImgId.Text = ""
+            txtImageTitle.Text = ""
+            txtImageDesc.Text = ""
+            txtImageNote.Text = ""
+            txtImageCreateDate.Text = ""
+            txtImageUpdate.Text = ""
+            btImageCancel.Enabled = False
+            btImageSave.Enabled = False
+            btRemoveImage.Enabled = False
+            btPrev.Enabled = False
+            btNext.Enabled = False
+            pbImage.Image = Nothing
         End If
 
         atttb = nowNewsData.getAttatchData()
@@ -198,7 +215,18 @@ Public Class fmNewEdit
                 gvAttList.Rows(firstIdx).Selected = True
                 ApplyAtt()
             End If
-
+        Else
+            ' As when the last attachment is removed, nothing of the previous article's stays.
+            nowAttData = Nothing
+            txtAttId.Text = ""
+            txtAttName.Text = ""
+            txtAttNote.Text = ""
+            txtAttDesc.Text = ""
+            txtAttCreateTime.Text = ""
+            txtAttUpdateTime.Text = ""
+            btAttDel.Enabled = False
+            btAttCancel.Enabled = False
+            btAttSave.Enabled = False
         End If
         BindTextChangedEvent()
 
@@ -496,13 +524,17 @@ Public Class fmNewEdit
         Return
     End Sub
     ''' <summary>
-    ''' AddHandler does not check for an existing subscription. Each call adds one more, and the
-    ''' handler then runs once per call made.
+    ''' AddHandler does not check for an existing subscription, so each handler is taken off first
+    ''' and stays attached once however often an article is loaded.
     ''' </summary>
     Public Sub BindTextChangedEvent()
+        RemoveHandler txtTitleMain.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtTitleMain.TextChanged, AddressOf TextBox_TextChanged
+        RemoveHandler txtTitleSub.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtTitleSub.TextChanged, AddressOf TextBox_TextChanged
+        RemoveHandler txtNote.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtNote.TextChanged, AddressOf TextBox_TextChanged
+        RemoveHandler txtContent.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtContent.TextChanged, AddressOf TextBox_TextChanged
     End Sub
     ''' <summary>
@@ -528,11 +560,13 @@ Public Class fmNewEdit
             btSave.Enabled = False
             btCancel.Enabled = False
 
-            btNewsNext.Enabled = True
-            btNewsPrev.Enabled = True
+            ' Back at the stored text, an unsaved article still can't be paged, posted or deleted,
+            ' and posting is allowed only for -1 and 1, as newsUpdate sets it.
+            btNewsNext.Enabled = nowNewsData.FindData
+            btNewsPrev.Enabled = nowNewsData.FindData
 
-            btPost.Enabled = True
-            btDel.Enabled = True
+            btPost.Enabled = nowNewsData.FindData AndAlso (nowNewsData.uploadState = -1 OrElse nowNewsData.uploadState = 1)
+            btDel.Enabled = nowNewsData.FindData
         End If
         ' Example: a body of 12345 characters shows as "12,345".
         txtWordCount.Text = String.Format("{0:#,0}", txtContent.Text.Length)
@@ -668,6 +702,8 @@ Public Class fmNewEdit
     End Sub
     Private Sub gvImageList_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles gvImageList.CellMouseDoubleClick
         Dim idx As Integer = e.RowIndex
+        ' A double-click on the column header has no row.
+        If idx < 0 Then Return
 
         ApplyImage(idx)
     End Sub
@@ -784,7 +820,7 @@ Public Class fmNewEdit
 
     End Sub
     ''' <summary>
-    ''' A new object is built from the boxes. nowImgData is not reloaded here.
+    ''' A new object is built from the boxes; once saved, it is what later edits are compared with.
     ''' </summary>
     Private Sub btImageSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btImageSave.Click
         Dim _data As New newsImage
@@ -796,6 +832,7 @@ Public Class fmNewEdit
         _data.imgUpdateTime = NowTimeStr()
         _data.imgId = txtImgId.Text
         If _data.Upload Then
+            nowImgData = _data
             txtImageUpdate.Text = Str2Time(_data.imgUpdateTime)
 
             btRemoveImage.Enabled = True
@@ -1114,6 +1151,8 @@ Public Class fmNewEdit
             ' post the record becomes 1 and the event sends 0.
             RaiseEvent Send(newsId, versionMain)
         End With
+        ' The article is shown again as posted, so posting again waits for a new save.
+        newsUpdate(newsId)
     End Sub
 #Region "class"
     ''' <summary>

@@ -195,10 +195,13 @@ Public Class fmNewsEditv2
             btSave.Enabled = False
             btCancel.Enabled = False
 
-            btNewsNext.Enabled = True
-            btNewsPrev.Enabled = True
-            btPost.Enabled = True
-            btDel.Enabled = True
+            ' Back at the stored text, an unsaved article still can't be paged, published or
+            ' deleted, and publishing follows newsUpdate's rule.
+            Dim unpackPath As String = String.Format("{0}\unpack\{1}", savePath, txtNewsId.Text)
+            btNewsNext.Enabled = nowNewsData.FindData
+            btNewsPrev.Enabled = nowNewsData.FindData
+            btPost.Enabled = nowNewsData.FindData AndAlso (nowNewsData.uploadState = newsState.None OrElse nowNewsData.uploadState = newsState.InputDone OrElse (IO.Directory.Exists(unpackPath) AndAlso Directory.GetFiles(unpackPath, "*.jpg").Count > 0))
+            btDel.Enabled = nowNewsData.FindData
         End If
         txtWordCount.Text = String.Format("{0:#,0}", txtContent.Text.Length)
     End Sub
@@ -310,6 +313,8 @@ Public Class fmNewsEditv2
 
     Private Sub gvImageList_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gvImageList.CellMouseDoubleClick
         Dim idx As Integer = e.RowIndex
+        ' A double-click on the column header has no row.
+        If idx < 0 Then Exit Sub
         ApplyImage(idx)
     End Sub
 
@@ -907,7 +912,7 @@ Public Class fmNewsEditv2
         '設定焦點
         txtContent.Focus()
         '標題讀寫屬性
-        If nowNewsData.versionMain > 0 Then txtTitleMain.ReadOnly = True
+        txtTitleMain.ReadOnly = nowNewsData.versionMain > 0
         '(2) 控制項狀態
         btDel.Enabled = True
         btCancel.Enabled = False '取消
@@ -965,6 +970,23 @@ Public Class fmNewsEditv2
             ' afterwards.
             tcGroup.SelectedIndex = 0
             tcIPTC.SelectedIndex = 0
+        Else
+            ' As when the last photo is removed, nothing of the previous article's photo stays.
+            nowImgData = Nothing
+            txtImgId.Text = ""
+            txtImageTitle.Text = ""
+            txtImageDesc.Text = ""
+            txtImageNote.Text = ""
+            txtImageCreateDate.Text = ""
+            txtImageUpdate.Text = ""
+            btImageCancel.Enabled = False
+            btImageSave.Enabled = False
+            btRemoveImage.Enabled = False
+            btPrev.Enabled = False
+            btNext.Enabled = False
+            pbImage.Image = Nothing
+            pgIPTC.SelectedObject = New ImageIPTC
+            pgEXIF.SelectedObject = New ImageEXIF
         End If
         Dim attData As ADOTable = nowNewsData.getAttatchData()
         gvAttList.Rows.Clear()
@@ -981,6 +1003,18 @@ Public Class fmNewsEditv2
                 gvAttList.Rows(f0).Selected = True
                 ApplyAtt()
             End If
+        Else
+            ' As when the last attachment is deleted, nothing of the previous article's stays.
+            nowAttData = Nothing
+            txtAttId.Text = ""
+            txtAttName.Text = ""
+            txtAttNote.Text = ""
+            txtAttDesc.Text = ""
+            txtAttCreateTime.Text = ""
+            txtAttUpdateTime.Text = ""
+            btAttDel.Enabled = False
+            btAttCancel.Enabled = False
+            btAttSave.Enabled = False
         End If
 
 
@@ -1080,6 +1114,8 @@ Public Class fmNewsEditv2
         dNews.uploadState = newsState.Uploaded
         dNews.Send()
         RaiseEvent Send(newsId, oldVersion, sendType)
+        ' The article is shown again as the post left it, and publishing follows newsUpdate's rule.
+        newsUpdate(newsId)
     End Sub
 
     Private Sub fmNewsEditv2_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -169,7 +169,10 @@ Public Class fmNewsEditv3
 
     Public Sub BindTextChangedEvent()
         ' These handlers are attached in code rather than with Handles, so text set before the
-        ' first call triggers no check.
+        ' first call triggers no check. As in BindTextKeyDownEvent, they are taken off first.
+        RemoveHandler txtTitleMain.TextChanged, AddressOf TextBox_TextChanged
+        RemoveHandler txtNote.TextChanged, AddressOf TextBox_TextChanged
+        RemoveHandler txtContent.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtTitleMain.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtNote.TextChanged, AddressOf TextBox_TextChanged
         AddHandler txtContent.TextChanged, AddressOf TextBox_TextChanged
@@ -206,10 +209,13 @@ Public Class fmNewsEditv3
         Else
             btSave.Enabled = False
             btCancel.Enabled = False
-            btNewsNext.Enabled = True
-            btNewsPrev.Enabled = True
-            btPost.Enabled = True
-            btDel.Enabled = True
+            ' Back at the stored text, an unsaved article still can't be paged, posted or deleted,
+            ' and posting follows newsUpdate's rule.
+            Dim savePath_NewsIdUnpack As String = String.Format("{0}\unpack\{1}", savePath, txtNewsId.Text)
+            btNewsNext.Enabled = nowNewsData.FindData
+            btNewsPrev.Enabled = nowNewsData.FindData
+            btPost.Enabled = nowNewsData.FindData AndAlso (nowNewsData.uploadState = -1 OrElse nowNewsData.uploadState = 1 OrElse (System.IO.Directory.Exists(savePath_NewsIdUnpack) AndAlso System.IO.Directory.GetFiles(savePath_NewsIdUnpack, "*.jpg").Count > 0))
+            btDel.Enabled = nowNewsData.FindData
         End If
 
         ' This is a character count with a thousands separator, so 1234 gives "1,234".
@@ -349,6 +355,10 @@ Public Class fmNewsEditv3
 
     Private Sub gvImageList_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gvImageList.CellMouseDoubleClick
         Dim idx As Integer = e.RowIndex
+        ' A double-click on the column header has no row.
+        If idx < 0 Then
+            Exit Sub
+        End If
         ApplyImage(idx)
     End Sub
 
@@ -391,6 +401,7 @@ Public Class fmNewsEditv3
     Public Sub ApplyImage(ByVal idx As Integer)
         Dim imgId As String = gvImageList.Rows(idx).Cells(1).Value
         Dim imgCopy As Bitmap = gvImageList.Rows(idx).Cells(0).Value
+        IsIPTCChanged = False
         nowImgData = New newsImage(imgId)
 
         ' Setting these boxes raises Img_TextChanged. The button states are reset further down.
@@ -530,6 +541,8 @@ Public Class fmNewsEditv3
 
         If imgData.Upload Then
             SaveIPTC2Image()
+            IsIPTCChanged = False
+            nowImgData = imgData
             Me.txtImageUpdate.Text = Str2Time(imgData.imgUpdateTime)
             btRemoveImage.Enabled = True
 
@@ -605,18 +618,20 @@ Public Class fmNewsEditv3
     Private Sub btImageCancel_Click(sender As Object, e As EventArgs) Handles btImageCancel.Click
         If AskBox("是否確定放棄修改內容", CType(sender, Button)) = MsgBoxResult.Yes Then
             If AskBox("再次確定放棄修改內容", CType(sender, Button)) = MsgBoxResult.Yes Then
+                IsIPTCChanged = False
                 txtImageTitle.Text = nowImgData.imgTitle
                 txtImageDesc.Text = nowImgData.imgDesc
                 txtImageNote.Text = nowImgData.imgNote
                 txtImgObjName.Text = nowImgData.ObjName
+                ' As in ApplyImage, the IPTC caption and headline are shown before the buttons are
+                ' reset.
+                GetImageIPTC()
 
                 btRemoveImage.Enabled = True
                 btImageCancel.Enabled = False
                 btImageSave.Enabled = False
                 btPrev.Enabled = True
                 btNext.Enabled = True
-
-                GetImageIPTC()
 
                 ' As in ApplyImage, prev and next are turned off at the first and last row.
                 Dim idx As Integer = gvImageList.SelectedCells(0).RowIndex
@@ -934,11 +949,13 @@ Public Class fmNewsEditv3
 #Region "is for News Article"
 
     Public Function newsUpdate(ByVal _newsId As Integer) As Boolean
-        nowNewsData = New news(_newsId)
+        ' An id that is not found leaves the shown article and its data as they are.
+        Dim found As New news(_newsId)
 
-        If nowNewsData.FindData = False Then
+        If found.FindData = False Then
             Return False
         End If
+        nowNewsData = found
 
         txtNewsId.Text = nowNewsData.newsId
         txtTitleMain.Text = nowNewsData.titleMain
@@ -960,9 +977,7 @@ Public Class fmNewsEditv3
 
         ' versionMain rises only when posting, so the title is locked once the article has been
         ' posted.
-        If nowNewsData.versionMain > 0 Then
-            txtTitleMain.ReadOnly = True
-        End If
+        txtTitleMain.ReadOnly = nowNewsData.versionMain > 0
 
         btDel.Enabled = True
         btCancel.Enabled = False
@@ -1031,6 +1046,24 @@ Public Class fmNewsEditv3
             ApplyImage(firstRowIndex)
             tcGroup.SelectedIndex = 0
             tcIPTC.SelectedIndex = 0
+        Else
+            ' As when the last image is removed, nothing of the previous article's image stays.
+            nowImgData = Nothing
+            txtImgId.Text = ""
+            txtImageTitle.Text = ""
+            txtImageDesc.Text = ""
+            txtImageNote.Text = ""
+            txtImageCreateDate.Text = ""
+            txtImageUpdate.Text = ""
+            txtImgObjName.Text = ""
+            btImageCancel.Enabled = False
+            btImageSave.Enabled = False
+            btRemoveImage.Enabled = False
+            btPrev.Enabled = False
+            btNext.Enabled = False
+            pbImage.Image = Nothing
+            pgIPTC.SelectedObject = New ImageIPTC()
+            pgEXIF.SelectedObject = New ImageEXIF
         End If
 
         BindTextChangedEvent()
@@ -1151,6 +1184,8 @@ Public Class fmNewsEditv3
 
             RaiseEvent Send(newsId, lastVersion, sendType)
         End With
+        ' The article is shown again as the post left it, and posting follows newsUpdate's rule.
+        newsUpdate(newsId)
     End Sub
 
     Private Sub fmNewsEditv2_Load(sender As Object, e As EventArgs) Handles Me.Load

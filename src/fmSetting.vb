@@ -53,13 +53,14 @@ Public Class fmSetting
             tbFontSize.Value = ui.fontSize
             fbSettingDir.SelectedPath = txtSaveDir.Text
             defaultUnitCode = ui.unitCode
-            ' Setting Value in code does not raise Scroll, so the preview is refreshed by hand.
-            tbFontSize_Scroll(tbFontSize, Nothing)
         Else
             txtSaveDir.Text = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\NewsEdit"
             If Not IO.Directory.Exists(txtSaveDir.Text) Then IO.Directory.CreateDirectory(txtSaveDir.Text)
             fbSettingDir.SelectedPath = txtSaveDir.Text
         End If
+        ' Setting Value in code does not raise Scroll, so the preview is refreshed by hand, for a
+        ' new profile's default size too.
+        tbFontSize_Scroll(tbFontSize, Nothing)
         ' A unit is preselected only when its code matches the saved one. A new profile or an
         ' unknown code leaves nothing selected, so saving stops until a unit is chosen.
         getArea.EachItem(Sub(code As String, name As String, fullName As String)

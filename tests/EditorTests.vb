@@ -174,6 +174,7 @@ Public Class EditorTests
         Using f As New fmCategory With {.Value = "04003002"}
             f.Show()
             Assert.Equal("經濟、商業與金融", f.cbCategoryMain.Text)
+            Assert.Equal("電腦與資訊科技", f.cbCategoryProperty.Text)
             Assert.Equal({"04003000", "04003001", "04003002", "04003005"}, f.cbCategorySub.Items.Cast(Of fmCategory.ComboBoxItem)().Select(Function(i) i.Value))
             Assert.Equal("04003002", f.Value)
 
@@ -219,6 +220,47 @@ Public Class EditorTests
             f.btCancel.PerformClick()
             Assert.Equal("第一則", f.txtTitleMain.Text)
             Assert.Equal("內容", f.txtContent.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RevertedTypingLeavesANewArticleUnposted()
+        AddProfile()
+        Using f As New fmNewsEditv2
+            f.newsAdd()
+            f.Show()
+            f.txtTitleMain.Text = "草稿"
+            f.txtTitleMain.Text = ""
+            Assert.False(f.btPost.Enabled)
+            Assert.False(f.btDel.Enabled)
+            Assert.False(f.btNewsNext.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PostedArticleStaysLockedAndLeavesNothingOnTheNext()
+        AddProfile()
+        AddNews(261215001, "已發佈")
+        Assert.True((New news(261215001) With {.versionMain = 1, .uploadState = newsState.Uploaded_No_Image}).Send())
+        Assert.True((New newsImage With {.imgId = "20261215001", .newsId = 261215001}).AddNew())
+        Assert.True((New newsAttach With {.attId = "2026120001", .newsId = 261215001, .attName = "a.txt"}).addNew())
+        AddNews(261215002, "未發佈")
+        Using f As New fmNewsEditv2
+            f.newsUpdate(261215001)
+            f.Show()
+            f.txtContent.Text &= "改"
+            f.txtContent.Text = "內容"
+            Assert.False(f.btPost.Enabled)
+            Assert.True(f.btNewsNext.Enabled)
+            Assert.True(f.txtTitleMain.ReadOnly)
+            Assert.Equal("2026120001", f.txtAttId.Text)
+
+            f.btNewsNext.PerformClick()
+            Assert.False(f.txtTitleMain.ReadOnly)
+            Assert.Equal("", f.txtImgId.Text)
+            Assert.False(f.btRemoveImage.Enabled)
+            Assert.Equal("", f.txtAttId.Text)
+            Assert.False(f.btAttDel.Enabled)
         End Using
     End Sub
 
