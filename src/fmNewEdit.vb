@@ -702,8 +702,6 @@ Public Class fmNewEdit
     End Sub
     Private Sub gvImageList_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles gvImageList.CellMouseDoubleClick
         Dim idx As Integer = e.RowIndex
-        ' A double-click on the column header has no row.
-        If idx < 0 Then Return
 
         ApplyImage(idx)
     End Sub

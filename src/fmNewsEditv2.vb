@@ -313,8 +313,6 @@ Public Class fmNewsEditv2
 
     Private Sub gvImageList_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gvImageList.CellMouseDoubleClick
         Dim idx As Integer = e.RowIndex
-        ' A double-click on the column header has no row.
-        If idx < 0 Then Exit Sub
         ApplyImage(idx)
     End Sub
 

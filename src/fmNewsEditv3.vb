@@ -355,10 +355,6 @@ Public Class fmNewsEditv3
 
     Private Sub gvImageList_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gvImageList.CellMouseDoubleClick
         Dim idx As Integer = e.RowIndex
-        ' A double-click on the column header has no row.
-        If idx < 0 Then
-            Exit Sub
-        End If
         ApplyImage(idx)
     End Sub
 
