@@ -252,10 +252,6 @@ Public Class ImageEXIF
     <DisplayName("白平衡模式")> _
     Public Property Lightsource() As String
         Get
-            ' Nothing shows as an empty cell, as in Flash; as a number it would read as 0.
-            If _lightsource Is Nothing Then
-                Return ""
-            End If
             Dim lightsourceValue As String = _lightsource
             Dim name As String = ""
             ' This is a numeric comparison, as in Exposureprogram, so non-numeric text throws
