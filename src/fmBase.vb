@@ -58,15 +58,15 @@ Public Class fmBase
 
     Public Function state2name(ByVal uploadState As Integer) As String
         Select Case uploadState
-            Case -1
+            Case newsState.None
                 Return "未傳送"
-            Case 1
+            Case newsState.InputDone
                 Return "修改未傳"
-            Case 2
+            Case newsState.Uploaded
                 Return "傳送中"
-            Case 3
+            Case newsState.Uploaded_No_Image
                 Return "己傳送"
-            Case 4
+            Case newsState.UploadFailed
                 Return "傳送失敗"
             Case Else
                 Return "未定義"

@@ -148,7 +148,7 @@ Public Class fmNewEdit
         ' uploadState is -1 after the first save, 1 after a later save, and 2 after publishing.
         ' Posting is allowed only for -1 and 1, so posting again requires a new save first.
         Select Case nowNewsData.uploadState
-            Case -1, 1
+            Case newsState.None, newsState.InputDone
                 btPost.Enabled = True
             Case Else
                 btPost.Enabled = False
@@ -412,7 +412,7 @@ Public Class fmNewEdit
     End Sub
 
     ''' <summary>
-    ''' Alt+1..6 inserts the symbols listed in lbSymbol. Keys.D1 is 49, so subtracting 48 gives the
+    ''' Alt+1..6 inserts the symbols listed in lbSymbol. Subtracting Keys.D0 from Keys.D1 gives the
     ''' 1-based index for Mid. Example: Alt+3 gives 3, which is "、".
     ''' </summary>
     Private Sub TextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTitleMain.KeyDown, txtTitleSub.KeyDown, txtContent.KeyDown, txtNote.KeyDown
@@ -424,7 +424,7 @@ Public Class fmNewEdit
             e.Handled = True
             mySymbol = "，。、：「」"
             If e.KeyCode >= Keys.D1 And e.KeyCode <= Keys.D6 Then
-                symbolIdx = (e.KeyCode - 48)
+                symbolIdx = (e.KeyCode - Keys.D0)
                 cursorIdx = tb.SelectionStart
                 ' Replacing Text resets the caret and raises TextChanged, so the caret is put back
                 ' after the inserted symbol.
@@ -475,7 +475,7 @@ Public Class fmNewEdit
             editNews.versionSub = stateNews.versionSub + 1
             ' Counts characters, with line breaks included, not words.
             editNews.wordCount = nContent.Length
-            editNews.uploadState = 1
+            editNews.uploadState = newsState.InputDone
             editNews.createTime = stateNews.createTime
 
             isSuccess = editNews.Update()
@@ -495,7 +495,7 @@ Public Class fmNewEdit
             editNews.wordCount = nContent.Length
             editNews.imgCount = 0
             editNews.uploadTime = ""
-            editNews.uploadState = -1
+            editNews.uploadState = newsState.None
 
             isSuccess = editNews.AddNew()
         End If
@@ -565,7 +565,7 @@ Public Class fmNewEdit
             btNewsNext.Enabled = nowNewsData.FindData
             btNewsPrev.Enabled = nowNewsData.FindData
 
-            btPost.Enabled = nowNewsData.FindData AndAlso (nowNewsData.uploadState = -1 OrElse nowNewsData.uploadState = 1)
+            btPost.Enabled = nowNewsData.FindData AndAlso (nowNewsData.uploadState = newsState.None OrElse nowNewsData.uploadState = newsState.InputDone)
             btDel.Enabled = nowNewsData.FindData
         End If
         ' Example: a body of 12345 characters shows as "12,345".
@@ -1143,7 +1143,7 @@ Public Class fmNewEdit
         With _nowNewsData
             .versionMain += 1
             .uploadTime = NowTimeStr()
-            .uploadState = 2
+            .uploadState = newsState.Uploaded
             .Send()
             ' The event carries versionMain as read before the increment. Example: on the first
             ' post the record becomes 1 and the event sends 0.

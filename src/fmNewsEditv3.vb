@@ -121,7 +121,7 @@ Public Class fmNewsEditv3
             ' newsUpdate accepts for posting.
             nnews.versionSub = tnews.versionSub + 1
             nnews.wordCount = newsContent.Length
-            nnews.uploadState = 1
+            nnews.uploadState = newsState.InputDone
             nnews.createTime = tnews.createTime
 
             isSuccess = nnews.Update
@@ -140,7 +140,7 @@ Public Class fmNewsEditv3
             nnews.wordCount = newsContent.Length
             nnews.imgCount = 0
             nnews.uploadTime = ""
-            nnews.uploadState = -1
+            nnews.uploadState = newsState.None
             isSuccess = nnews.AddNew
         End If
 
@@ -214,7 +214,7 @@ Public Class fmNewsEditv3
             Dim savePath_NewsIdUnpack As String = String.Format("{0}\unpack\{1}", savePath, txtNewsId.Text)
             btNewsNext.Enabled = nowNewsData.FindData
             btNewsPrev.Enabled = nowNewsData.FindData
-            btPost.Enabled = nowNewsData.FindData AndAlso (nowNewsData.uploadState = -1 OrElse nowNewsData.uploadState = 1 OrElse (System.IO.Directory.Exists(savePath_NewsIdUnpack) AndAlso System.IO.Directory.GetFiles(savePath_NewsIdUnpack, "*.jpg").Count > 0))
+            btPost.Enabled = nowNewsData.FindData AndAlso (nowNewsData.uploadState = newsState.None OrElse nowNewsData.uploadState = newsState.InputDone OrElse (System.IO.Directory.Exists(savePath_NewsIdUnpack) AndAlso System.IO.Directory.GetFiles(savePath_NewsIdUnpack, "*.jpg").Count > 0))
             btDel.Enabled = nowNewsData.FindData
         End If
 
@@ -990,7 +990,7 @@ Public Class fmNewsEditv3
         ' States -1 and 1 enable posting. The unpack-folder check below can enable it for any
         ' state.
         Select Case nowNewsData.uploadState
-            Case -1, 1
+            Case newsState.None, newsState.InputDone
                 btPost.Enabled = True
 
             Case Else
@@ -1002,7 +1002,7 @@ Public Class fmNewsEditv3
         If Not System.IO.Directory.Exists(savePath_NewsIdUnpack) Then
         ElseIf System.IO.Directory.GetFiles(savePath_NewsIdUnpack, "*.jpg").Count = 0 Then
         Else
-            If nowNewsData.uploadState = 3 Then
+            If nowNewsData.uploadState = newsState.Uploaded_No_Image Then
                 txtStateName.Text = "有圖未傳"
             End If
 
@@ -1103,12 +1103,12 @@ Public Class fmNewsEditv3
 
         If e.Alt Then
             Dim symbolList As String = "，。、：「」"
-            ' 49 to 54 are the top-row digit keys 1 to 6. Numpad digits have other key codes and
-            ' insert nothing.
-            If e.KeyCode >= 49 And e.KeyCode <= 54 Then
+            ' Keys.D1 to Keys.D6 are the top-row digit keys 1 to 6. Numpad digits have other key
+            ' codes and insert nothing.
+            If e.KeyCode >= Keys.D1 And e.KeyCode <= Keys.D6 Then
 
                 ' Mid is 1-based, so Alt+1 takes the first symbol and Alt+3 gives "、".
-                Dim key As Integer = e.KeyCode - 48
+                Dim key As Integer = e.KeyCode - Keys.D0
                 tb.Paste(Mid(symbolList, key, 1))
             End If
         End If
@@ -1174,7 +1174,7 @@ Public Class fmNewsEditv3
             .uploadTime = nowTimeStr()
             ' In newsUpdate, any state other than -1 or 1 leaves posting disabled unless the
             ' unpack folder holds jpg files.
-            .uploadState = 2
+            .uploadState = newsState.Uploaded
 
             .Send()
 
