@@ -24,7 +24,7 @@ Public Class fmNewsEditv2
         tbFontSize_Scroll(tbFontSize, New EventArgs())
     End Sub
 
-    Private Sub fmNewEdit_MouseWheel(sender As Object, e As MouseEventArgs) Handles MyBase.MouseWheel
+    Private Sub fmNewsEditv2_MouseWheel(sender As Object, e As MouseEventArgs) Handles MyBase.MouseWheel
         Dim oldValue = tbFontSize.Value
         If e.Delta < 0 Then
             ' The value is clamped to the slider's range, so extra wheel turns at either end do
@@ -837,14 +837,14 @@ Public Class fmNewsEditv2
         ' Reuses the caption change check so an IPTC grid edit enables Save and Cancel.
         Img_TextChanged(Nothing, Nothing)
     End Sub
-    Private Sub fmNewEdit_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub fmNewsEditv2_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing is refused while the story has unsaved edits.
         If btSave.Enabled Then
             MsgBox("新聞稿尚未儲存, 請先儲存資料或放棄修改")
             e.Cancel = True
         End If
     End Sub
-    Private Sub fmNewEdit_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub fmNewsEditv2_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview lets the form see Esc first. Esc closes only when nothing is unsaved.
         If e.KeyCode = Keys.Escape And btSave.Enabled = False Then
             Me.Close()

@@ -6,7 +6,7 @@ Public Class fmNewsEditv3
     Dim objColor As New Dictionary(Of String, Color)
     Dim IsIPTCChanged As Boolean = False
 
-    Private Sub fmNewEdit_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+    Private Sub fmNewsEditv3_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
         Dim x As Integer = tbFontSize.Value
 
         ' Each wheel event moves one step regardless of Delta size, kept within Minimum and
@@ -872,7 +872,7 @@ Public Class fmNewsEditv3
         Img_TextChanged(Nothing, Nothing)
     End Sub
 
-    Private Sub fmNewEdit_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub fmNewsEditv3_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing is refused while the article has unsaved edits.
         If btSave.Enabled = True Then
             MsgBox("新聞稿尚未儲存, 請先儲存資料或放棄修改")
@@ -880,7 +880,7 @@ Public Class fmNewsEditv3
         End If
     End Sub
 
-    Private Sub fmNewEdit_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub fmNewsEditv3_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview lets Escape close the form from any control, but only when there are no
         ' unsaved article edits.
         If e.KeyCode = Keys.Escape And btSave.Enabled = False Then
@@ -1184,7 +1184,7 @@ Public Class fmNewsEditv3
         newsUpdate(newsId)
     End Sub
 
-    Private Sub fmNewsEditv2_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub fmNewsEditv3_Load(sender As Object, e As EventArgs) Handles Me.Load
         txtTitleMain.Size = Me.GetNewSize(New Size(340, 66))
         txtImageNote.Size = Me.GetNewSize(New Size(197, 179))
         Me.txtImgObjName.ReadOnly = True
