@@ -692,7 +692,7 @@ Public Class fmNewEdit
             Dim _newsData As New news
             _newsData.newsId = txtNewsId.Text
             _newsData.imgCount = _newsImageData.getImageCount()
-            _newsData.UploadImageCount()
+            _newsData.UpdateImageCount()
 
             ' idx is still -1 when no image was added, and ApplyImage needs a valid row.
             If idx > -1 Then
@@ -786,7 +786,7 @@ Public Class fmNewEdit
                 _nowNewsData = New news
                 _nowNewsData.newsId = _nowData.newsId
                 _nowNewsData.imgCount = _nowData.getImageCount()
-                _nowNewsData.UploadImageCount()
+                _nowNewsData.UpdateImageCount()
 
                 gvImageList.Rows.Remove(gvImageList.Rows(idx))
                 Dim rowCount As Integer = gvImageList.RowCount
@@ -829,7 +829,7 @@ Public Class fmNewEdit
         _data.imgNote = txtImageNote.Text
         _data.imgUpdateTime = NowTimeStr()
         _data.imgId = txtImgId.Text
-        If _data.Upload Then
+        If _data.Update Then
             nowImgData = _data
             txtImageUpdate.Text = Str2Time(_data.imgUpdateTime)
 

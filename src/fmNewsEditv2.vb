@@ -305,7 +305,7 @@ Public Class fmNewsEditv2
             ' The image count is recounted from the stored rows rather than incremented, so a
             ' failed AddNew does not skew it.
             dNewsA.imgCount = dNewsImageA.getImageCount
-            dNewsA.UploadImageCount()
+            dNewsA.UpdateImageCount()
 
             If fIdx > -1 Then ApplyImage(fIdx)
         End With
@@ -405,7 +405,7 @@ Public Class fmNewsEditv2
         Dim dNews As New news
         dNews.newsId = dImage.newsId
         dNews.imgCount = dImage.getImageCount
-        dNews.UploadImageCount()
+        dNews.UpdateImageCount()
 
         '更新介面
         gvImageList.Rows.Remove(gvImageList.Rows(idx))
@@ -442,7 +442,7 @@ Public Class fmNewsEditv2
         data.imgNote = txtImageNote.Text ' 新聞圖備註
         data.imgUpdateTime = nowTimeStr() ' 修改時間
         data.imgId = txtImgId.Text ' 圖片編號
-        If data.Upload Then ' 通知使用者資料動作成功
+        If data.Update Then ' 通知使用者資料動作成功
             ' The IPTC tags are written into the unpack file only after the database update
             ' succeeds.
             SaveIPTC2Image()

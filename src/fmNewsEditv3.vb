@@ -344,7 +344,7 @@ Public Class fmNewsEditv3
             ' The count comes from the stored records after the loop, not from the number of files
             ' picked.
             articleData.imgCount = imgData.getImageCount
-            articleData.UploadImageCount()
+            articleData.UpdateImageCount()
 
             ' This shows the first added image. Nothing changes when every AddNew failed.
             If gvIndex > -1 Then
@@ -481,7 +481,7 @@ Public Class fmNewsEditv3
                 Dim articleData As New news
                 articleData.newsId = DeleteImageData.newsId
                 articleData.imgCount = DeleteImageData.getImageCount
-                articleData.UploadImageCount()
+                articleData.UpdateImageCount()
                 gvImageList.Rows.Remove(gvImageList.Rows(idx))
 
                 Dim imgCount As Integer = gvImageList.RowCount
@@ -535,7 +535,7 @@ Public Class fmNewsEditv3
         imgData.imgId = txtImgId.Text
         imgData.ObjName = txtImgObjName.Text
 
-        If imgData.Upload Then
+        If imgData.Update Then
             SaveIPTC2Image()
             IsIPTCChanged = False
             nowImgData = imgData

@@ -2,7 +2,7 @@ Imports System.Data.SqlServerCe
 
 ''' <summary>
 ''' In-memory copy of one row of the news table. Fields are set by the caller and then written by
-''' AddNew, Update, Send, SendFinish, Delete or UploadImageCount. Each of these writes only its own
+''' AddNew, Update, Send, SendFinish, Delete or UpdateImageCount. Each of these writes only its own
 ''' columns.
 ''' </summary>
 Public Class news
@@ -295,7 +295,7 @@ Public Class news
     Return String.Format("<{0}>{1}</{0}>", "network", xmlString)
   End Function
 
-  Public Function UploadImageCount() As Boolean
+  Public Function UpdateImageCount() As Boolean
     SetParam()
     Dim sql As String = "UPDATE News SET imgCount=@imgCount WHERE newsId = @newsId"
     db.Param("@newsId").Value = newsId

@@ -106,7 +106,7 @@ Public Class newsImage
     ''' Leaves the create and delete times unchanged. Only a row matching both imgId and newsId is
     ''' touched.
     ''' </summary>
-    Public Function Upload() As Boolean
+    Public Function Update() As Boolean
         SetParam()
         db.Param("@imgId").Value = imgId
         db.Param("@newsId").Value = newsId
