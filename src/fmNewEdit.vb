@@ -396,19 +396,19 @@ Public Class fmNewEdit
     End Sub
 
     Private Sub Button_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSave.Enter
-        Dim tb As Button
+        Dim bt As Button
         Dim key As String
-        tb = DirectCast(sender, Button)
-        key = tb.Name
-        If Not objColor.ContainsKey(key) Then objColor.Add(key, tb.BackColor)
-        tb.BackColor = Color.Pink
+        bt = DirectCast(sender, Button)
+        key = bt.Name
+        If Not objColor.ContainsKey(key) Then objColor.Add(key, bt.BackColor)
+        bt.BackColor = Color.Pink
     End Sub
     Private Sub Button_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSave.LostFocus
-        Dim tb As Button
+        Dim bt As Button
         Dim key As String
-        tb = DirectCast(sender, Button)
-        key = tb.Name
-        If objColor.ContainsKey(key) Then tb.BackColor = objColor(key)
+        bt = DirectCast(sender, Button)
+        key = bt.Name
+        If objColor.ContainsKey(key) Then bt.BackColor = objColor(key)
     End Sub
 
     ''' <summary>

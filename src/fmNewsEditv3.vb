@@ -1126,22 +1126,22 @@ Public Class fmNewsEditv3
         Dim userData As New userInfo
         Dim savePath As String = userData.savePath
 
-        Dim savePath_NewsId As String = String.Format("{0}\unpack\{1}", savePath, txtNewsId.Text)
+        Dim savePath_NewsIdUnpack As String = String.Format("{0}\unpack\{1}", savePath, txtNewsId.Text)
 
         '建立暫存資料夾
-        If Not System.IO.Directory.Exists(savePath_NewsId) Then
-            System.IO.Directory.CreateDirectory(savePath_NewsId)
+        If Not System.IO.Directory.Exists(savePath_NewsIdUnpack) Then
+            System.IO.Directory.CreateDirectory(savePath_NewsIdUnpack)
         End If
 
         Dim sendType As sendType = sendType.SendAll
-        Dim A As DialogResult = DialogResult.OK
+        Dim msgRst As DialogResult = DialogResult.OK
         ' The send-type question is asked only when the unpack folder holds jpg files. Otherwise
         ' everything is sent.
-        If System.IO.Directory.GetFiles(savePath_NewsId, "*.jpg").Count > 0 Then
-            A = fmSendType.ShowDialog()
+        If System.IO.Directory.GetFiles(savePath_NewsIdUnpack, "*.jpg").Count > 0 Then
+            msgRst = fmSendType.ShowDialog()
         End If
 
-        Select Case A
+        Select Case msgRst
             Case Windows.Forms.DialogResult.Yes
                 sendType = sendType.SendTextOnly  '僅傳送文字
             Case Windows.Forms.DialogResult.No
@@ -1154,7 +1154,7 @@ Public Class fmNewsEditv3
                 Exit Sub
         End Select
 
-        Dim xmlPath As String = String.Format("{0}\info.xml", savePath_NewsId)
+        Dim xmlPath As String = String.Format("{0}\info.xml", savePath_NewsIdUnpack)
 
         ' The old file is deleted first because OpenOrCreate on a longer existing file would leave
         ' its tail bytes after the new content.

@@ -45,12 +45,12 @@ Public Class newsAttach
   ''' </summary>
   Public Function getNextId() As String
     Dim ymStr As String = String.Format("{0}{1:00}", Now.Year, Now.Month)
-    Dim newsId As String = db.GetScalar(String.Format("SELECT top(1) attId FROM newsAttach WHERE attId between '{0}0000' and '{0}9999' ORDER BY attId DESC", ymStr))
-    If newsId = "" Then
+    Dim strMaxAttId As String = db.GetScalar(String.Format("SELECT top(1) attId FROM newsAttach WHERE attId between '{0}0000' and '{0}9999' ORDER BY attId DESC", ymStr))
+    If strMaxAttId = "" Then
       Return String.Format("{0}{1:0000}", ymStr, 1)
     End If
     ' Characters 6 to 9 are the sequence after the 6-character year-month prefix.
-    Return String.Format("{0}{1:0000}", ymStr, CInt(newsId.Substring(6, 4)) + 1)
+    Return String.Format("{0}{1:0000}", ymStr, CInt(strMaxAttId.Substring(6, 4)) + 1)
 
   End Function
 
